@@ -150,7 +150,7 @@ class Cls_Mem
     {
         try
         {
-            acsLA.Flush();            
+            acsLA.WriteArray(0, new byte[acsLA.Capacity], 0, (int)acsLA.Capacity);
             return true;
         }
         catch (Exception ex)
@@ -163,7 +163,7 @@ class Cls_Mem
     {
         try
         {
-            acsLD.Flush();
+            acsLD.WriteArray(0, new byte[acsLD.Capacity], 0, (int)acsLD.Capacity);
             return true;
         }
         catch (Exception ex)

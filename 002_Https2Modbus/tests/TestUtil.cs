@@ -75,7 +75,7 @@ static class TestUtil
     /// <summary>The shared program folder that the build writes the three programs into.</summary>
     public static string ProgramDir()
     {
-        var d = new DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory);
+        var d = new DirectoryInfo(Path.GetDirectoryName(typeof(TestUtil).Assembly.Location));
         while (!File.Exists(Path.Combine(d.FullName, "Https2Modbus.slnx"))) d = d.Parent;
         return Path.Combine(d.FullName, "bin");
     }
