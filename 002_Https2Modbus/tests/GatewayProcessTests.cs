@@ -83,10 +83,13 @@ public class GatewayStartTests : IClassFixture<GatewayStartTests.Run>
     [Fact]
     public void G4_ServesTheConfiguredRegistersAndBits()
     {
-        byte[] regs = TestUtil.Modbus(gw.Port, 4, 0, 4);
-        Assert.Equal(new byte[] { 0, 0, 0, 0, 0, 11, 1, 4, 8 }, regs.Take(9));
-        Assert.Equal(17, regs.Length);
-        Assert.Equal(new byte[] { 0, 0, 0, 0, 0, 4, 1, 2, 1, 0 }, TestUtil.Modbus(gw.Port, 2, 0, 1));
+        using (var conn = new ModbusConn(gw.Port))
+        {
+            byte[] regs = conn.Query(4, 0, 4);
+            Assert.Equal(new byte[] { 0, 0, 0, 0, 0, 11, 1, 4, 8 }, regs.Take(9));
+            Assert.Equal(17, regs.Length);
+            Assert.Equal(new byte[] { 0, 0, 0, 0, 0, 4, 1, 2, 1, 0 }, conn.Query(2, 0, 1));
+        }
     }
 
     [Fact]

@@ -162,17 +162,21 @@ public class GatewayTests : IClassFixture<GatewayFixture>
         {
             Assert.True(TestUtil.WaitFor(() => Priv.Get<TcpListener>(f.Frm, "m_listener") != null, 10));
             byte[] head = { 0, 0, 0, 0, 0, 11, 1, 3, 8 };
-            Assert.Equal(head.Concat(new byte[] { 0x3F, 0xC0, 0, 0, 0x00, 0x01, 0x23, 0x45 }), TestUtil.Modbus(port, 3, 0, 4));
-            f.ComSet.ModbusByteorder = 1;
-            head[7] = 4;
-            Assert.Equal(head.Concat(new byte[] { 0, 0, 0x3F, 0xC0, 0x23, 0x45, 0x00, 0x01 }), TestUtil.Modbus(port, 4, 0, 4));
-            Assert.Equal(new byte[] { 0, 0, 0, 0, 0, 4, 1, 1, 1, 0x05 }, TestUtil.Modbus(port, 1, 0, 3));
-            Assert.Null(TestUtil.Modbus(port, 6, 0, 1));          // an unknown function is not answered
+            using (var conn = new ModbusConn(port))
+            {
+                Assert.Equal(head.Concat(new byte[] { 0x3F, 0xC0, 0, 0, 0x00, 0x01, 0x23, 0x45 }), conn.Query(3, 0, 4));
+                f.ComSet.ModbusByteorder = 1;
+                head[7] = 4;
+                Assert.Equal(head.Concat(new byte[] { 0, 0, 0x3F, 0xC0, 0x23, 0x45, 0x00, 0x01 }), conn.Query(4, 0, 4));
+                Assert.Equal(new byte[] { 0, 0, 0, 0, 0, 4, 1, 1, 1, 0x05 }, conn.Query(1, 0, 3));
+                Assert.Null(conn.Query(6, 0, 1));          // an unknown function is not answered
+            }
             Assert.Contains("Modbus 要求内容不明", f.Frm.g_log.Tail(3, "Shift-JIS"));
 
             f.ComSet.ModbusFilterOn = 1;
             f.ComSet.ModbusFilterIP = "10.0.0.1,";
-            Assert.Null(TestUtil.Modbus(port, 3, 0, 2));
+            using (var conn = new ModbusConn(port))
+                Assert.Null(conn.Query(3, 0, 2));
             Assert.Contains("接続フィルタに登録されていないIP", f.Frm.g_log.Tail(1, "Shift-JIS"));
         }
         finally

@@ -80,24 +80,6 @@ static class TestUtil
         return Path.Combine(d.FullName, "bin");
     }
 
-    /// <summary>One Modbus/TCP request; returns the answer, or null when the server closes.</summary>
-    public static byte[] Modbus(int port, byte func, int start, int count)
-    {
-        using (var c = new TcpClient("127.0.0.1", port))
-        {
-            var s = c.GetStream();
-            s.ReadTimeout = 5000;
-            s.Write(new byte[] { 0, 1, 0, 0, 0, 6, 1, func, (byte)(start >> 8), (byte)start, (byte)(count >> 8), (byte)count }, 0, 12);
-            var buf = new byte[300];
-            try
-            {
-                int n = s.Read(buf, 0, buf.Length);
-                return n == 0 ? null : buf.Take(n).ToArray();
-            }
-            catch (IOException) { return null; }
-        }
-    }
-
     public static bool WaitFor(Func<bool> cond, int seconds)
     {
         var sw = Stopwatch.StartNew();
@@ -108,4 +90,32 @@ static class TestUtil
         }
         return cond();
     }
+}
+
+/// <summary>A Modbus/TCP client connection; each query returns the answer, or null when none comes.</summary>
+sealed class ModbusConn : IDisposable
+{
+    readonly TcpClient client;
+    readonly NetworkStream stream;
+
+    public ModbusConn(int port)
+    {
+        client = new TcpClient("127.0.0.1", port);
+        stream = client.GetStream();
+        stream.ReadTimeout = 5000;
+    }
+
+    public byte[] Query(byte func, int start, int count)
+    {
+        stream.Write(new byte[] { 0, 1, 0, 0, 0, 6, 1, func, (byte)(start >> 8), (byte)start, (byte)(count >> 8), (byte)count }, 0, 12);
+        var buf = new byte[300];
+        try
+        {
+            int n = stream.Read(buf, 0, buf.Length);
+            return n == 0 ? null : buf.Take(n).ToArray();
+        }
+        catch (IOException) { return null; }
+    }
+
+    public void Dispose() => client.Close();
 }

@@ -196,6 +196,95 @@ Partial Public Class FrmSub
     End Sub
 #End Region
 
+#Region "行追加・削除・登録"
+    Private Sub Btn_Aadd_Click(sender As Object, e As EventArgs) Handles Btn_Aadd.Click
+        RowAdd(DGViewMA, False)
+    End Sub
+
+    Private Sub Btn_Aladd_Click(sender As Object, e As EventArgs) Handles Btn_Aladd.Click
+        RowAdd(DGViewMA, True)
+    End Sub
+
+    Private Sub Btn_Adel_Click(sender As Object, e As EventArgs) Handles Btn_Adel.Click
+        RowDel(DGViewMA)
+    End Sub
+
+    Private Sub Btn_Dadd_Click(sender As Object, e As EventArgs) Handles Btn_Dadd.Click
+        RowAdd(DGViewMD, False)
+    End Sub
+
+    Private Sub Btn_Dladd_Click(sender As Object, e As EventArgs) Handles Btn_Dladd.Click
+        RowAdd(DGViewMD, True)
+    End Sub
+
+    Private Sub Btn_Ddel_Click(sender As Object, e As EventArgs) Handles Btn_Ddel.Click
+        RowDel(DGViewMD)
+    End Sub
+
+    Private Sub Btn_Cadd_Click(sender As Object, e As EventArgs) Handles Btn_Cadd.Click
+        RowAdd(DGViewC, False)
+    End Sub
+
+    Private Sub Btn_Cladd_Click(sender As Object, e As EventArgs) Handles Btn_Cladd.Click
+        RowAdd(DGViewC, True)
+    End Sub
+
+    Private Sub Btn_Cdel_Click(sender As Object, e As EventArgs) Handles Btn_Cdel.Click
+        RowDel(DGViewC)
+    End Sub
+
+    ''' <summary> 選択行の位置（未選択・最終行指定時は最後）に行を追加 </summary>
+    Private Sub RowAdd(ByVal dgv As DataGridView, ByVal bLast As Boolean)
+        Dim idx As Integer = dgv.Rows.Count
+        If Not bLast AndAlso dgv.CurrentRow IsNot Nothing Then idx = dgv.CurrentRow.Index
+        dgv.Rows.Insert(idx, 1)
+        If dgv IsNot DGViewC Then
+            dgv.Rows(idx).Cells(2).Value = ARR_TYPENAME(0)
+            dgv.Rows(idx).Cells(3).Value = ARR_FLGNAME(0)
+        End If
+        dgv.CurrentCell = dgv.Rows(idx).Cells(0)
+        RowCountDisp()
+    End Sub
+
+    ''' <summary> 選択行を削除 </summary>
+    Private Sub RowDel(ByVal dgv As DataGridView)
+        For Each row As DataGridViewRow In dgv.SelectedRows
+            dgv.Rows.Remove(row)
+        Next
+        RowCountDisp()
+    End Sub
+
+    Private Sub RowCountDisp()
+        Lbl_AMax.Text = "(" & CStr(DGViewMA.Rows.Count) & "件)"
+        Lbl_DMax.Text = "(" & CStr(DGViewMD.Rows.Count) & "件)"
+        Lbl_CCount.Text = "(" & CStr(DGViewC.Rows.Count) & "件)"
+    End Sub
+
+    ''' <summary> 選択中のクラウド信号を、表示中のModbusリストの選択行に登録 </summary>
+    Private Sub Btn_Put_Click(sender As Object, e As EventArgs) Handles Btn_Put.Click
+        Dim dgv As DataGridView = ModbusGridShown()
+        If dgv Is Nothing OrElse dgv.CurrentRow Is Nothing OrElse DGViewC.CurrentRow Is Nothing Then Exit Sub
+        dgv.CurrentRow.Cells(4).Value = DGViewC.CurrentRow.Cells(0).Value
+        dgv.CurrentRow.Cells(5).Value = DGViewC.CurrentRow.Cells(1).Value
+        dgv.CurrentRow.Cells(6).Value = DGViewC.CurrentRow.Cells(2).Value
+    End Sub
+
+    ''' <summary> 表示中のModbusリストの選択行からクラウド信号を解除 </summary>
+    Private Sub Btn_Del_Click(sender As Object, e As EventArgs) Handles Btn_Del.Click
+        Dim dgv As DataGridView = ModbusGridShown()
+        If dgv Is Nothing OrElse dgv.CurrentRow Is Nothing Then Exit Sub
+        dgv.CurrentRow.Cells(4).Value = ""
+        dgv.CurrentRow.Cells(5).Value = ""
+        dgv.CurrentRow.Cells(6).Value = ""
+    End Sub
+
+    Private Function ModbusGridShown() As DataGridView
+        If TabControl.SelectedTab Is TabPage1 Then Return DGViewMA
+        If TabControl.SelectedTab Is TabPage2 Then Return DGViewMD
+        Return Nothing
+    End Function
+#End Region
+
 #Region "パラメータファイル読込"
     Private Function ReadIni() As Boolean
         Try

@@ -46,7 +46,7 @@ Partial Public Class FrmSub
             '[System]
             lsection = "System"
             Call PutIniString(lsection, "DispTitle", TBox_Title.Text, dataPath)
-            info = ReplaceCrLfToForm(TBox_Comment.Text)
+            info = ReplaceCrLfToText(TBox_Comment.Text)
             Call PutIniString(lsection, "Comment", info, dataPath)
 
             'アップデート時削除選択

@@ -10,7 +10,9 @@ Imports System.Management
 ''' Shared helpers for file dialogs, text splitting, CSV reading, the INI password, registry access
 ''' and the C: volume serial.
 ''' </summary>
-Module Mdl_CommonFunc
+Public Module Mdl_CommonFunc
+
+    Public ENCKEY_NET As Object = "<NETWORK_ENCRYPTION_KEY>"
 
     ''' <summary>
     ''' Holds a path with its creation and last-write times, as filled by ReadFileDate; Flg starts

@@ -4,7 +4,7 @@ Imports System.Text
 ''' INI access through the Win32 profile API; pass a full path as lpFileName, since a bare file name
 ''' is looked up in the Windows directory.
 ''' </summary>
-Module Mdl_Ini
+Public Module Mdl_Ini
 
     ''' <summary>
     ''' Windows APIを定義するクラス

@@ -15,7 +15,6 @@ Module Mdl_Main
     ''' already stored unreadable.
     ''' </summary>
     Public ENCKEY_PW As Object = "<PASSWORD_ENCRYPTION_KEY>"
-    Public ENCKEY_NET As Object = "<NETWORK_ENCRYPTION_KEY>"
 
     Public ENCKEY_PLIC As Object = "<LICENSE_ENCRYPTION_KEY>"
 

@@ -27,7 +27,7 @@ Module RWA_LogFile
     Public Declare Function RWA_LFOpen Lib "RWA_LogFile" (ByVal nFName As String, ByVal nFileCountMax As Integer, ByVal nFileSizeMax As Integer, ByVal nOptions As Integer, ByVal nOutputPattern As Integer, ByVal nOffCycleMax As Integer, ByVal nOnCycleMax As Integer) As Integer
     Public Declare Function RWA_LFOpenFromProfile Lib "RWA_LogFile" (ByVal nSection As String, ByVal nFName As String, ByVal nFileCountMaxEntry As String, ByVal nFileSizeMaxEntry As String, ByVal nOptionsEntry As String, ByVal nOutputPatternEntry As String, ByVal nOffCycleMaxEntry As String, ByVal nOnCycleMaxEntry As String, ByVal nProfile As String) As Integer
     Public Declare Function RWA_LFClose Lib "RWA_LogFile" (ByVal nHandle As Integer) As Integer
-    Public Declare Function RWA_LFPrint Lib "RWA_LogFile" (ByVal nHandle As Integer, ByVal nPatternNo As Integer, ByVal nMessageID As Integer, ByVal nFlag As Integer, ByVal nString As String) As Integer
+    Public Declare Function RWA_LFPrint Lib "RWA_LogFile" (ByVal nHandle As Integer, ByVal nPatternNo As Integer, Optional ByVal nMessageID As Integer = -1, Optional ByVal nFlag As Integer = -1, <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.LPStr)> Optional ByVal nString As String = "") As Integer
     Public Declare Function RWA_LFIsOpen Lib "RWA_LogFile" (ByVal nHandle As Integer) As Integer
     Public Declare Function RWA_LFFlush Lib "RWA_LogFile" (ByVal nHandle As Integer) As Integer
     Public Declare Function RWA_LFEnableFlush Lib "RWA_LogFile" (ByVal nHandle As Integer, ByVal nEnable As Integer) As Integer

@@ -124,6 +124,28 @@ Partial Public Class FrmSub
         Lbl_CMax.Left = 1000 + Rat
     End Sub
 #End Region
+#Region "タブ切替"
+    ''' <summary>
+    ''' クラウド信号リストと登録/解除ボタンはModbus信号リストのタブでのみ表示
+    ''' </summary>
+    Private Sub TabControl_SelectedIndexChanged(sender As Object, e As EventArgs) Handles TabControl.Selected, TabControl.SelectedIndexChanged
+        If TabControl.SelectedTab Is Nothing OrElse DGViewC Is Nothing Then Exit Sub
+        Dim bModbus As Boolean = (TabControl.SelectedTab Is TabPage1 Or TabControl.SelectedTab Is TabPage2)
+        For Each c As Control In New Control() {DGViewC, Lbl_Cloud, Lbl_CMax, Lbl_CCount, Btn_Cimport, Btn_Cadd, Btn_Cladd, Btn_Cdel, Btn_Put, Btn_Del, Btn_Mimport}
+            If c IsNot Nothing Then c.Visible = bModbus
+        Next
+        If bModbus Then FrmResize()
+    End Sub
+#End Region
+#Region "パスワード変更"
+    Private Sub Pct_PwRst_Click(sender As Object, e As EventArgs) Handles Pct_PwRst.Click
+        Dim frm As New Frm_ChangePw
+        frm.SettingPassword = Password
+        If frm.ShowDialog(Me) = DialogResult.OK Then
+            Password = frm.SettingPassword
+        End If
+    End Sub
+#End Region
 #Region "再読み込み"
     ''' <summary>
     ''' Modbus信号リスト　再読込み
