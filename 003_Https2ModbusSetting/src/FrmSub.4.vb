@@ -197,40 +197,13 @@ Partial Public Class FrmSub
 #End Region
 
 #Region "行追加・削除・登録"
-    Private Sub Btn_Aadd_Click(sender As Object, e As EventArgs) Handles Btn_Aadd.Click
-        RowAdd(DGViewMA, False)
+    Private Sub Btn_RowAdd_Click(sender As Object, e As EventArgs) Handles Btn_Aadd.Click, Btn_Aladd.Click, Btn_Dadd.Click, Btn_Dladd.Click, Btn_Cadd.Click, Btn_Cladd.Click
+        Dim dgv As DataGridView = If(sender Is Btn_Aadd Or sender Is Btn_Aladd, DGViewMA, If(sender Is Btn_Dadd Or sender Is Btn_Dladd, DGViewMD, DGViewC))
+        RowAdd(dgv, sender Is Btn_Aladd Or sender Is Btn_Dladd Or sender Is Btn_Cladd)
     End Sub
 
-    Private Sub Btn_Aladd_Click(sender As Object, e As EventArgs) Handles Btn_Aladd.Click
-        RowAdd(DGViewMA, True)
-    End Sub
-
-    Private Sub Btn_Adel_Click(sender As Object, e As EventArgs) Handles Btn_Adel.Click
-        RowDel(DGViewMA)
-    End Sub
-
-    Private Sub Btn_Dadd_Click(sender As Object, e As EventArgs) Handles Btn_Dadd.Click
-        RowAdd(DGViewMD, False)
-    End Sub
-
-    Private Sub Btn_Dladd_Click(sender As Object, e As EventArgs) Handles Btn_Dladd.Click
-        RowAdd(DGViewMD, True)
-    End Sub
-
-    Private Sub Btn_Ddel_Click(sender As Object, e As EventArgs) Handles Btn_Ddel.Click
-        RowDel(DGViewMD)
-    End Sub
-
-    Private Sub Btn_Cadd_Click(sender As Object, e As EventArgs) Handles Btn_Cadd.Click
-        RowAdd(DGViewC, False)
-    End Sub
-
-    Private Sub Btn_Cladd_Click(sender As Object, e As EventArgs) Handles Btn_Cladd.Click
-        RowAdd(DGViewC, True)
-    End Sub
-
-    Private Sub Btn_Cdel_Click(sender As Object, e As EventArgs) Handles Btn_Cdel.Click
-        RowDel(DGViewC)
+    Private Sub Btn_RowDel_Click(sender As Object, e As EventArgs) Handles Btn_Adel.Click, Btn_Ddel.Click, Btn_Cdel.Click
+        RowDel(If(sender Is Btn_Adel, DGViewMA, If(sender Is Btn_Ddel, DGViewMD, DGViewC)))
     End Sub
 
     ''' <summary> 選択行の位置（未選択・最終行指定時は最後）に行を追加 </summary>
