@@ -22,7 +22,7 @@ Public Class Cls_HttpPUSHLOG
                 If ProxyUrl <> "" Then
                     Dim webProxy = New System.Net.WebProxy(ProxyUrl, ProxyPort)
                     handler.Proxy = webProxy
-                    handler.Proxy.Credentials = New System.Net.NetworkCredential
+                    handler.Proxy.Credentials = New System.Net.NetworkCredential(ProxyUser, ProxyPass)
                     handler.UseProxy = True
                 End If
 

@@ -44,6 +44,53 @@ Public Class LocalServer
     End Sub
 End Class
 
+''' <summary>A local HTTP proxy: refuses a request without the expected Proxy-Authorization, passes the others on to the cloud at target.</summary>
+Public Class AuthProxy
+    Implements IDisposable
+    Public ReadOnly Port As Integer
+    Private ReadOnly listener As New TcpListener(IPAddress.Loopback, 0)
+
+    Public Sub New(userPass As String, target As String)
+        listener.Start()
+        Port = CType(listener.LocalEndpoint, IPEndPoint).Port
+        Dim t As New Threading.Thread(
+            Sub()
+                While True
+                    Try
+                        Using c = listener.AcceptTcpClient(), s = c.GetStream()
+                            Dim r As New StreamReader(s)
+                            Dim url As String = r.ReadLine().Split(" "c)(1)
+                            Dim head As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
+                            Dim line As String = r.ReadLine()
+                            While line <> ""
+                                head(line.Split(":"c)(0)) = line.Substring(line.IndexOf(":") + 1).Trim()
+                                line = r.ReadLine()
+                            End While
+                            Dim status As String = "407 Proxy Authentication Required", body As String = ""
+                            If head.ContainsKey("Proxy-Authorization") AndAlso head("Proxy-Authorization") = "Basic " & Convert.ToBase64String(Encoding.ASCII.GetBytes(userPass)) Then
+                                Dim wc As New WebClient()
+                                wc.Headers("X-Pushlog-API-Key") = head("X-Pushlog-API-Key")
+                                status = "200 OK"
+                                body = wc.DownloadString(target & New Uri(url).PathAndQuery.TrimStart("/"c))
+                            End If
+                            Dim data As Byte() = Encoding.UTF8.GetBytes("HTTP/1.1 " & status & vbCrLf & "Proxy-Authenticate: Basic realm=""p""" & vbCrLf & "Connection: close" & vbCrLf &
+                                                                        "Content-Length: " & Encoding.UTF8.GetByteCount(body) & vbCrLf & vbCrLf & body)
+                            s.Write(data, 0, data.Length)
+                        End Using
+                    Catch ex As Exception
+                        Return
+                    End Try
+                End While
+            End Sub)
+        t.IsBackground = True
+        t.Start()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        listener.Stop()
+    End Sub
+End Class
+
 ''' <summary>Answers as the MMCloud/Y's-Cloud and PUSHLOG services do, for the clients' tests.</summary>
 Public Module FakeClouds
     Public Function MMCloud() As LocalServer
@@ -211,6 +258,20 @@ Public Class SignalListTests
         Dim rows As New SortedList(Of Integer, String())
         Assert.True(ReadCSV(rows, dir & "/pl.csv"))
         Assert.Equal("D101", rows(2)(5))
+
+        ' through a proxy that asks for the user and password typed in the form
+        Using srv = FakeClouds.Pushlog(), proxy As New AuthProxy("pu:pp", srv.Url)
+            frm.TBox_PL_Url.Text = "http://pushlog.test/V1/"
+            frm.LBox_PL_CloudList_Val.Items.RemoveAt(1)
+            frm.TBox_Path.Text = dir & "\px.csv"
+            frm.CBox_Proxy.Checked = True
+            frm.TBox_ProxyUrl.Text = "127.0.0.1"
+            frm.TBox_ProxyPort.Text = CStr(proxy.Port)
+            frm.TBox_ProxyUser.Text = "pu"
+            frm.TBox_ProxyPass.Text = "pp"
+            Assert.Equal({"信号リストを作成しました。"}, Run())
+        End Using
+        Assert.Equal(File.ReadAllLines(dir & "/pl.csv"), File.ReadAllLines(dir & "/px.csv"))
     End Sub
 
     <Fact>
