@@ -18,6 +18,12 @@ Partial Public Class FrmSub
 
     Public Sub New()
         InitializeComponent()
+        ' The Modbus list pages take their anchors at the designer's page size (Mono took them from the tab control's default size).
+        For Each pg As TabPage In {TabPage1, TabPage2}
+            pg.SuspendLayout()
+            pg.Size = New Size(792, 534)
+            pg.ResumeLayout(False)
+        Next
         ' Without a readable password setting, End stops the process here, before Load runs.
         If ReadPassWord(strPassword) = False Then
             MsgBox("設定ファイルが見つかりません。プログラムを終了します。", MsgBoxStyle.Exclamation)

@@ -79,6 +79,16 @@ Public Class SettingToolTests
 
     <Fact>
     Public Sub S4_ModbusRowsAreAddedDeletedEditedImportedAndLinkedToCloudSignals()
+        ' the grid and the row buttons lie inside their page at the start size and after a resize
+        For Each size In {frm.Size, New Drawing.Size(1270, 1000)}
+            frm.Size = size
+            Application.DoEvents()
+            For Each pg As TabPage In {frm.TabPage1, frm.TabPage2}
+                For Each c As Control In pg.Controls
+                    Assert.True(pg.ClientRectangle.Contains(c.Bounds), c.Name & " " & c.Bounds.ToString() & " in " & pg.ClientRectangle.ToString())
+                Next
+            Next
+        Next
         frm.TabControl.SelectedTab = frm.TabPage1
         frm.DGViewMA.CurrentCell = frm.DGViewMA.Rows(1).Cells(0)
         frm.Btn_Aadd.PerformClick()                                    ' inserted at the selected row
