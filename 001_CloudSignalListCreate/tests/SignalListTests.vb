@@ -296,13 +296,6 @@ Public Class SignalListTests
             If Not p.HasExited Then p.Kill()
         End Try
     End Sub
-
-    Private Shared Function Xdotool(args As String) As String
-        Dim x As Process = Process.Start(New ProcessStartInfo("xdotool", args) With {.UseShellExecute = False, .RedirectStandardOutput = True})
-        Dim out As String = x.StandardOutput.ReadToEnd()
-        x.WaitForExit()
-        Return out
-    End Function
 End Class
 
 ''' <summary>The two cloud clients of the tool against a local listener.</summary>

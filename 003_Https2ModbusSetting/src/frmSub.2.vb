@@ -79,6 +79,8 @@ Partial Public Class FrmSub
         If MessageBox.Show("終了しますか？", APP_NAME, MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = System.Windows.Forms.DialogResult.Yes Then
             'アプリケーション終了
             If g_LogNo <> 0 Then RWA_LogFile.RWA_LFPrint(g_LogNo, 1, -1, -1, "#INFO# End!!")
+            ' The exit closes the form without asking again (Mono's Application.Exit raises Closing once more).
+            RemoveHandler Closing, AddressOf FrmSub_Closing
             Application.Exit()
             Return True
         Else

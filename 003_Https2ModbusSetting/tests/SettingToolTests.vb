@@ -1,3 +1,5 @@
+Imports System.Diagnostics
+
 ''' <summary>One test a job of the setting tool, through FrmSub and its dialogs as the program joins them.</summary>
 Public Class SettingToolTests
     Implements IDisposable
@@ -229,6 +231,43 @@ Public Class SettingToolTests
         msgs = Dialogs.Run(Sub() frm.Close(), DialogResult.No)
         Assert.Equal({"終了しますか？"}, msgs)
         Assert.True(frm.Visible)
+
+        ' started as a user starts it, はい ends the program after that one question
+        Dim bin As String = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(GetType(FrmSub).Assembly.Location), "../../../../../bin"))
+        For Each f In Directory.GetFiles(bin)
+            File.Copy(f, files.F(Path.GetFileName(f)))
+        Next
+        File.Delete(files.F("Https2ModbusSetting.log"))
+        Dim psi As New ProcessStartInfo("mono", "Https2ModbusSetting.exe") With {.WorkingDirectory = files.Dir, .UseShellExecute = False}
+        psi.EnvironmentVariables("MONO_IOMAP") = "all"
+        Dim windows = Function() Xdotool("search --onlyvisible --name ""^Cloud Socket Q """).Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+        Dim known As New List(Of String)(windows())       ' this test's own form has the same title
+        Dim win = Function() As String
+                      Dim sw = Stopwatch.StartNew()
+                      Dim w As String = Nothing
+                      While w Is Nothing AndAlso sw.Elapsed.TotalSeconds < 30
+                          Threading.Thread.Sleep(300)
+                          w = windows().FirstOrDefault(Function(l) Not known.Contains(l))
+                      End While
+                      known.Add(w)
+                      Return w
+                  End Function
+        Dim p As Process = Process.Start(psi)
+        Try
+            win()
+            Threading.Thread.Sleep(1000)
+            Xdotool("key Return")                           ' the password reads back empty
+            Dim main As String = win()
+            Threading.Thread.Sleep(1000)
+            Dim at As Drawing.Point = frm.PointToClient(frm.Btn_End.PointToScreen(New Drawing.Point(frm.Btn_End.Width \ 2, frm.Btn_End.Height \ 2)))
+            Xdotool("mousemove --window " & main & " " & at.X & " " & at.Y & " click 1")
+            Threading.Thread.Sleep(1500)
+            Xdotool("key Tab Return")                       ' はい; いいえ is the default button
+            Assert.True(p.WaitForExit(15000))
+            Assert.Single(File.ReadAllLines(files.F("Https2ModbusSetting.log")).Where(Function(l) l.EndsWith("End!!")))
+        Finally
+            If Not p.HasExited Then p.Kill()
+        End Try
     End Sub
 
     <Fact>

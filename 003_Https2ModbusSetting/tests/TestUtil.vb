@@ -1,3 +1,4 @@
+Imports System.Diagnostics
 Imports System.Reflection
 Imports System.Text
 Imports System.Threading
@@ -71,6 +72,14 @@ Public Module Dialogs
     Public Sub Click(c As Control)
         GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(c, {EventArgs.Empty})
     End Sub
+
+    ''' <summary>Runs xdotool on the X display, as a user's mouse and keys.</summary>
+    Public Function Xdotool(args As String) As String
+        Dim x As Process = Process.Start(New ProcessStartInfo("xdotool", args) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Dim out As String = x.StandardOutput.ReadToEnd()
+        x.WaitForExit()
+        Return out
+    End Function
 
     Public Function TempDir() As String
         Dim d As String = Path.Combine(Path.GetTempPath(), "h2ms-" & Guid.NewGuid().ToString("N"))
