@@ -822,21 +822,21 @@ Public Class Frm_Main
                 Exit Sub
             End If
 
-            ' The path must contain a backslash, its folder part must exist, and it must not end
-            ' in a backslash. Otherwise it has no directory or no file name.
-            If InStrRev(TBox_Path.Text, "\") <= 0 Then
+            ' The path must contain a directory separator, its folder part must exist, and it must not end
+            ' in one. Otherwise it has no directory or no file name.
+            If InStrRev(TBox_Path.Text, IO.Path.DirectorySeparatorChar) <= 0 Then
                 MsgBox("設定された出力先に出力できません。", MsgBoxStyle.Exclamation, TITLE)
                 Call btnEnabled(True)
                 Exit Sub
             End If
 
-            If Not System.IO.Directory.Exists(Mid(TBox_Path.Text, 1, InStrRev(TBox_Path.Text, "\") - 1)) Then
+            If Not System.IO.Directory.Exists(Mid(TBox_Path.Text, 1, InStrRev(TBox_Path.Text, IO.Path.DirectorySeparatorChar) - 1)) Then
                 MsgBox("設定された出力先に出力できません。", MsgBoxStyle.Exclamation, TITLE)
                 Call btnEnabled(True)
                 Exit Sub
             End If
 
-            If Microsoft.VisualBasic.Right(TBox_Path.Text, 1) = "\" Then
+            If Microsoft.VisualBasic.Right(TBox_Path.Text, 1) = IO.Path.DirectorySeparatorChar Then
                 MsgBox("ファイル名が不正です。", MsgBoxStyle.Exclamation, TITLE)
                 Call btnEnabled(True)
                 Exit Sub

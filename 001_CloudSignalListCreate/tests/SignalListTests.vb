@@ -218,7 +218,7 @@ Public Class SignalListTests
     <Fact>
     Public Sub C5_RunWritesTheMMCloudSignalListAndChecksItsInput()
         Assert.Contains("出力ファイル名が設定されていません", Run().Single())
-        frm.TBox_Path.Text = dir & "\mm.txt"
+        frm.TBox_Path.Text = Path.Combine(dir, "mm.txt")                 ' as the file dialog gives it
         frm.TBox_MM_Url.Text = "http://127.0.0.1:1/"
         Assert.Contains("ネットワーク環境に問題があるか", Run().Single())        ' no cloud there
         Using srv = FakeClouds.MMCloud()
