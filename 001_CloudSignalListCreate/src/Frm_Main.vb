@@ -822,8 +822,8 @@ Public Class Frm_Main
                 Exit Sub
             End If
 
-            ' The path must contain a directory separator, its folder part must exist, and it must not end
-            ' in one. Otherwise it has no directory or no file name.
+            ' The path must contain a directory separator, its folder part must exist, and it must
+            ' not end in one. Otherwise it has no directory or no file name.
             If InStrRev(TBox_Path.Text, IO.Path.DirectorySeparatorChar) <= 0 Then
                 MsgBox("設定された出力先に出力できません。", MsgBoxStyle.Exclamation, TITLE)
                 Call btnEnabled(True)

@@ -18,7 +18,8 @@ Partial Public Class FrmSub
 
     Public Sub New()
         InitializeComponent()
-        ' The Modbus list pages take their anchors at the designer's page size (Mono took them from the tab control's default size).
+        ' The Modbus list pages take their anchors at the designer's page size (Mono took them
+        ' from the tab control's default size).
         For Each pg As TabPage In {TabPage1, TabPage2}
             pg.SuspendLayout()
             pg.Size = New Size(792, 534)
@@ -79,7 +80,8 @@ Partial Public Class FrmSub
         If MessageBox.Show("終了しますか？", APP_NAME, MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = System.Windows.Forms.DialogResult.Yes Then
             'アプリケーション終了
             If g_LogNo <> 0 Then RWA_LogFile.RWA_LFPrint(g_LogNo, 1, -1, -1, "#INFO# End!!")
-            ' The exit closes the form without asking again (Mono's Application.Exit raises Closing once more).
+            ' The exit closes the form without asking again (Mono's Application.Exit raises Closing
+            ' once more).
             RemoveHandler Closing, AddressOf FrmSub_Closing
             Application.Exit()
             Return True

@@ -108,10 +108,7 @@ Public Class GatewayLinkTests
     <Fact>
     Public Sub S9_TheGatewayReloadsTheSavedSettingsAndServesTheRows()
         Dim files As New SettingFiles(modbusPort:=FreePort())
-        Dim bin As String = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(GetType(FrmSub).Assembly.Location), "../../../../../bin"))
-        For Each f In Directory.GetFiles(bin)
-            File.Copy(f, files.F(Path.GetFileName(f)))
-        Next
+        files.InstallPrograms()
         Dim psi As New ProcessStartInfo("mono", "Https2Modbus.exe") With {.WorkingDirectory = files.Dir, .UseShellExecute = False}
         psi.EnvironmentVariables("MONO_IOMAP") = "all"
         psi.EnvironmentVariables("MONO_REGISTRY_PATH") = files.F("registry")

@@ -233,10 +233,7 @@ Public Class SettingToolTests
         Assert.True(frm.Visible)
 
         ' started as a user starts it, はい ends the program after that one question
-        Dim bin As String = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(GetType(FrmSub).Assembly.Location), "../../../../../bin"))
-        For Each f In Directory.GetFiles(bin)
-            File.Copy(f, files.F(Path.GetFileName(f)))
-        Next
+        files.InstallPrograms()
         File.Delete(files.F("Https2ModbusSetting.log"))
         Dim psi As New ProcessStartInfo("mono", "Https2ModbusSetting.exe") With {.WorkingDirectory = files.Dir, .UseShellExecute = False}
         psi.EnvironmentVariables("MONO_IOMAP") = "all"

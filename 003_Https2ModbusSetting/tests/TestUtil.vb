@@ -116,6 +116,14 @@ Public Class SettingFiles
         Return Path.Combine(Dir, name)
     End Function
 
+    ''' <summary>Copies the built programs (bin/) into this folder, as they are installed beside the files.</summary>
+    Public Sub InstallPrograms()
+        Dim bin As String = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(GetType(FrmSub).Assembly.Location), "../../../../../bin"))
+        For Each program In Directory.GetFiles(bin)
+            File.Copy(program, F(Path.GetFileName(program)))
+        Next
+    End Sub
+
     ''' <summary>Starts the tool's main form on these files: the program's INI names the settings file.</summary>
     Public Function Open(Optional messages As List(Of String) = Nothing) As FrmSub
         PutIniString("System", "File", F("Https2Modbus.csv"), ProgramIni())
