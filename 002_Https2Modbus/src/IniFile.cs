@@ -114,8 +114,7 @@ public class IniFile
     {
         try
         {
-            WritePrivateProfileString(section, key, value, this.filePath);
-            return true;
+            return WritePrivateProfileString(section, key, value, this.filePath) != 0;
         }
         catch (System.Exception e)
         {

@@ -53,7 +53,7 @@ public class LogFile
     }
 
 
-    public string Tail(int lines = 1, string encoding = "UTF-8")
+    public string Tail(int lines = 1, string encoding = "Shift-JIS")
     {
         int BUFFER_SIZE = 32;
         int index;

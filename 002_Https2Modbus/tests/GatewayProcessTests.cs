@@ -86,9 +86,9 @@ public class GatewayStartTests : IClassFixture<GatewayStartTests.Run>
         using (var conn = new ModbusConn(gw.Port))
         {
             byte[] regs = conn.Query(4, 0, 4);
-            Assert.Equal(new byte[] { 0, 0, 0, 0, 0, 11, 1, 4, 8 }, regs.Take(9));
+            Assert.Equal(new byte[] { 0, 1, 0, 0, 0, 11, 1, 4, 8 }, regs.Take(9));
             Assert.Equal(17, regs.Length);
-            Assert.Equal(new byte[] { 0, 0, 0, 0, 0, 4, 1, 2, 1, 0 }, conn.Query(2, 0, 1));
+            Assert.Equal(new byte[] { 0, 1, 0, 0, 0, 4, 1, 2, 1, 0 }, conn.Query(2, 0, 1));
         }
     }
 

@@ -106,6 +106,20 @@ public class GatewayTests : IClassFixture<GatewayFixture>
             Assert.Contains("device_sid=D9&data_point_sid=5,6,7&", srv.Requests[1]);
         }
         Assert.Equal((-42, 77u, (short)1), (f.Mem.MemLAGetI(21), f.Mem.MemLAGetU(23), f.Mem.MemLDGet(22)));
+
+        // a failed value request is logged and the values stay
+        using (var srv = new LocalServer((req, body, res) =>
+        {
+            if (req.Url.AbsolutePath.EndsWith("/token/")) return "{\"access_token\":\"T\"}";
+            res.StatusCode = 500;
+            return "";
+        }))
+        {
+            f.ComSet.CloudUrl = srv.Url;
+            await (Task<string>)Priv.Call(f.Frm, "Https_YsCloud");
+        }
+        Assert.Contains("クラウド データ取得失敗", f.Frm.g_log.Tail(1, "Shift-JIS"));
+        Assert.Equal(-42, f.Mem.MemLAGetI(21));
     }
 
     [Fact]
@@ -118,6 +132,7 @@ public class GatewayTests : IClassFixture<GatewayFixture>
             "{\"deviceId\":\"" + id + "\",\"deviceIndex\":" + idx + ",\"deviceName\":\"n\",\"dataType\":\"" + type + "\",\"dataFormat\":\"" + fmt + "\",\"scalingConfig\":{\"enabled\":false}}";
         using (var srv = new LocalServer((req, body, res) =>
             req.Headers["X-Pushlog-API-Key"] != "abc" ? null :
+            req.Url.AbsolutePath.EndsWith("/devices/100000000000009") ? "{}" :
             req.Url.AbsolutePath.Contains("/devices/") ?
                 "{\"gatewayId\":\"" + gw + "\",\"triggers\":[{\"messageId\":\"1\",\"devices\":[" + Dev("D1", 0, "符号なし", "HEX") + "," + Dev("D1", 1, "符号ありダブル", "DEC") + "]}," +
                 "{\"messageId\":\"2\",\"devices\":[" + Dev("B1", 0, "ビット", "BIN") + "]}]}" :
@@ -125,8 +140,10 @@ public class GatewayTests : IClassFixture<GatewayFixture>
                 "{\"messageId\":\"2\",\"deviceData\":[{\"deviceId\":\"B1\",\"deviceIndex\":0,\"displayValue\":\"1\"}]}]"))
         {
             f.ComSet.CloudUrl = srv.Url;
-            f.ComSet.CloudArray[0] = gw + ",";
-            f.ComSet.CloudArray[1] = "abc,";
+            // a gateway without a config before it, after a cycle that failed in full
+            f.ComSet.CloudArray[0] = "100000000000009," + gw + ",";
+            f.ComSet.CloudArray[1] = "abc,abc,";
+            Priv.Set(f.Frm, "m_httpsErrFlg", -1);
             await (Task<string>)Priv.Call(f.Frm, "Https_PUSHLOG");
         }
         Assert.Equal((255u, -5, (short)1), (f.Mem.MemLAGetU(31), f.Mem.MemLAGetI(33), f.Mem.MemLDGet(32)));
@@ -161,23 +178,42 @@ public class GatewayTests : IClassFixture<GatewayFixture>
         try
         {
             Assert.True(TestUtil.WaitFor(() => Priv.Get<TcpListener>(f.Frm, "m_listener") != null, 10));
-            byte[] head = { 0, 0, 0, 0, 0, 11, 1, 3, 8 };
+            byte[] head = { 0, 1, 0, 0, 0, 11, 1, 3, 8 };     // the request's transaction id comes back
             using (var conn = new ModbusConn(port))
             {
                 Assert.Equal(head.Concat(new byte[] { 0x3F, 0xC0, 0, 0, 0x00, 0x01, 0x23, 0x45 }), conn.Query(3, 0, 4));
                 f.ComSet.ModbusByteorder = 1;
                 head[7] = 4;
                 Assert.Equal(head.Concat(new byte[] { 0, 0, 0x3F, 0xC0, 0x23, 0x45, 0x00, 0x01 }), conn.Query(4, 0, 4));
-                Assert.Equal(new byte[] { 0, 0, 0, 0, 0, 4, 1, 1, 1, 0x05 }, conn.Query(1, 0, 3));
-                Assert.Null(conn.Query(6, 0, 1));          // an unknown function is not answered
+                Assert.Equal(new byte[] { 0, 1, 0, 0, 0, 4, 1, 1, 1, 0x05 }, conn.Query(1, 0, 3));
+
+                // without shared memory (a zero size in the ini) the local values are served
+                Priv.Set(f.Frm, "m_shareMemoryOn", false);
+                try
+                {
+                    Priv.Call(f.Frm, "setAna", 1, "2.5", 0);
+                    Priv.Call(f.Frm, "setDig", 3, "0");
+                    Assert.Equal(new byte[] { 0, 1, 0, 0, 0, 7, 1, 4, 4, 0, 0, 0x40, 0x20 }, conn.Query(4, 0, 2));
+                    Assert.Equal(new byte[] { 0, 1, 0, 0, 0, 4, 1, 1, 1, 0x01 }, conn.Query(1, 0, 3));
+                }
+                finally { Priv.Set(f.Frm, "m_shareMemoryOn", true); }
+                Assert.Empty(conn.Query(6, 0, 1));         // an unknown function is not answered; the connection is closed
             }
             Assert.Contains("Modbus 要求内容不明", f.Frm.g_log.Tail(3, "Shift-JIS"));
 
             f.ComSet.ModbusFilterOn = 1;
             f.ComSet.ModbusFilterIP = "10.0.0.1,";
             using (var conn = new ModbusConn(port))
-                Assert.Null(conn.Query(3, 0, 2));
+                Assert.Empty(conn.Query(3, 0, 2));        // refused and closed
             Assert.Contains("接続フィルタに登録されていないIP", f.Frm.g_log.Tail(1, "Shift-JIS"));
+
+            // a client that stays silent past the 15 s read timeout is closed
+            f.ComSet.ModbusFilterOn = 0;
+            using (var idle = new TcpClient("127.0.0.1", port))
+            {
+                idle.GetStream().ReadTimeout = 25000;
+                Assert.Equal(0, idle.GetStream().Read(new byte[1], 0, 1));
+            }
         }
         finally
         {

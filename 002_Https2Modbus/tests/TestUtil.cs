@@ -92,7 +92,7 @@ static class TestUtil
     }
 }
 
-/// <summary>A Modbus/TCP client connection; each query returns the answer, or null when none comes.</summary>
+/// <summary>A Modbus/TCP client connection; each query returns the answer, empty when the server closes, or null when none comes.</summary>
 sealed class ModbusConn : IDisposable
 {
     readonly TcpClient client;
@@ -112,7 +112,7 @@ sealed class ModbusConn : IDisposable
         try
         {
             int n = stream.Read(buf, 0, buf.Length);
-            return n == 0 ? null : buf.Take(n).ToArray();
+            return buf.Take(n).ToArray();
         }
         catch (IOException) { return null; }
     }

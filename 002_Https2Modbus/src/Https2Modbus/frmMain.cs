@@ -577,7 +577,7 @@ namespace Https2Modbus
                         i16 = (Int16)Math.Truncate(temp);
                         bRc = true;
 
-                        if (temp > 255 || temp < 1)
+                        if (temp > 255 || temp < 0)
                         {
                             i16 = 0;
                             bRc = false;
@@ -776,8 +776,8 @@ namespace Https2Modbus
                             {
                                 m_XL.MemLAClean();
                                 m_XL.MemLDClean();
-                                Array.Clear(m_memA, 0, LOCAL_MEM_SIZE - 1);
-                                Array.Clear(m_memD, 0, LOCAL_MEM_SIZE - 1);
+                                Array.Clear(m_memA, 0, LOCAL_MEM_SIZE);
+                                Array.Clear(m_memD, 0, LOCAL_MEM_SIZE);
                             }
 
                             if (m_listener != null)
@@ -789,6 +789,7 @@ namespace Https2Modbus
                     }
 
                     //管理リストにあるが30秒通信のないものは削除
+                    lock (m_modbuslist)
                     for (int i = m_modbuslist.Count-1; i >= 0; i--)
                     {
                         string key = m_modbuslist.Keys[i];
@@ -803,6 +804,7 @@ namespace Https2Modbus
                         }
                     }
                     //管理リストにあるがエラー表示から60分経過したもの(上限超過）は削除
+                    lock (m_modbuslist)
                     for (int i = m_modbusOverlist.Count - 1; i >= 0; i--)
                     {
                         string key = m_modbusOverlist.Keys[i];
@@ -812,6 +814,7 @@ namespace Https2Modbus
                         }
                     }
                     //管理リストにあるがエラー表示から60分経過したもの(フィルタNG）は削除
+                    lock (m_modbusNglist)
                     for (int i = m_modbusNglist.Count - 1; i >= 0; i--)
                     {
                         string key = m_modbusNglist.Keys[i];
@@ -1129,7 +1132,7 @@ namespace Https2Modbus
                         cnt = 0;
                         JObject jsonOut;
 
-                        jsonOut = JObject.Parse(retVal);
+                        jsonOut = (retVal == "" || retVal.IndexOf("[ERR] ") >= 0) ? new JObject() : JObject.Parse(retVal);
                         if (jsonOut["data"] == null)
                         {
                             output = "クラウド データ取得失敗 " + output;
@@ -1269,10 +1272,10 @@ namespace Https2Modbus
                                 JObject jsonOut;
 
                                 jsonOut = JObject.Parse(retVal);
-                                if (jsonOut["gatewayId"] == null && m_httpsErrFlg != -1)
+                                if (jsonOut["gatewayId"] == null)
                                 {
                                     output = "クラウド データ取得失敗(機体のトリガ情報) " + output + " s=" + retVal;
-                                    g_log.WriteTraceLog("[ERR] " + output);
+                                    if (m_httpsErrFlg != -1) g_log.WriteTraceLog("[ERR] " + output);
                                     cloudConnectErrCnt += 1;
                                 }
                                 else
@@ -1549,6 +1552,7 @@ namespace Https2Modbus
                     if (m_comSet.ModbusFilterOn == 1 && m_comSet.ModbusFilterIP.IndexOf(strRemoteIP + ",") < 0)
                     {
                         exeChk = false;
+                        lock (m_modbusNglist)
                         if (m_modbusNglist.IndexOfKey(strRemoteIP) < 0)
                         {
                             g_log.WriteTraceLog("[WARNING] Modbus 接続フィルタに登録されていないIPから接続要求がありました。IP=" + strRemoteIP, null);
@@ -1558,6 +1562,7 @@ namespace Https2Modbus
                     }
 
                     //リストに乗ってないIPだったら
+                    lock (m_modbuslist)
                     if (exeChk == true && m_modbuslist.IndexOfKey(strRemoteIP) < 0)
                     {
                         if (m_modbuslist.Count >= m_L.ModbusMax)
@@ -1585,6 +1590,10 @@ namespace Https2Modbus
                     if (exeChk == true)
                     {
                         th.Start(client);    //スレッドを開始
+                    }
+                    else
+                    {
+                        client.Close();
                     }
                     m_dispModbusConnectCnt = m_modbuslist.Count;
 
@@ -1639,12 +1648,15 @@ namespace Https2Modbus
                 string remoteIP = Cls_Sub.SplitGet(socket.Client.RemoteEndPoint.ToString(), ":", 0);
                 while (socket.Connected)
                 {
-                    if (m_threadStop_ModbusFlg == true || m_threadStopFlg == true || m_modbuslist.IndexOfKey(remoteIP)<0)      //自アプリ終了
+                    lock (m_modbuslist)
                     {
-                        break;
-                    }
+                        if (m_threadStop_ModbusFlg == true || m_threadStopFlg == true || m_modbuslist.IndexOfKey(remoteIP)<0)      //自アプリ終了
+                        {
+                            break;
+                        }
 
-                    m_modbuslist[remoteIP] = System.DateTime.Now;
+                        m_modbuslist[remoteIP] = System.DateTime.Now;
+                    }
 
                     networkStream = socket.GetStream();     //接続済みソケットを取得
                     networkStream.ReadTimeout = 15000;
@@ -1719,7 +1731,7 @@ namespace Https2Modbus
                             for (int j2 = 0; j2 < 8; j2++)
                             {
                                 //記憶域から値取得
-                                if (m_XL.MemLDGet(iQueryStrtAddr + j2 + i2 * 8, -1) != 0)
+                                if ((m_shareMemoryOn ? m_XL.MemLDGet(iQueryStrtAddr + j2 + i2 * 8, -1) : getDig(iQueryStrtAddr + j2 + i2 * 8)) != 0)
                                 {
                                     lbSetVal[j2] = true;
                                 }
@@ -1749,15 +1761,15 @@ namespace Https2Modbus
                                 byte[] bWriteU32Tmp = new byte[4];
                                 if (iType == 1)
                                 {
-                                    bWriteU32Tmp = BitConverter.GetBytes(m_XL.MemLAGetU(iQueryStrtAddr + i2, (uint)m_errVal));
+                                    bWriteU32Tmp = BitConverter.GetBytes(m_shareMemoryOn ? m_XL.MemLAGetU(iQueryStrtAddr + i2, (uint)m_errVal) : getAnaInt32(iQueryStrtAddr + i2));
                                 }
                                 else if (iType == 2)
                                 {
-                                    bWriteU32Tmp = BitConverter.GetBytes(m_XL.MemLAGetI(iQueryStrtAddr + i2, (int)m_errVal));
+                                    bWriteU32Tmp = BitConverter.GetBytes(m_shareMemoryOn ? m_XL.MemLAGetI(iQueryStrtAddr + i2, (int)m_errVal) : getAnaUInt32(iQueryStrtAddr + i2));
                                 }
                                 else
                                 {
-                                    bWriteU32Tmp = BitConverter.GetBytes(m_XL.MemLAGetS(iQueryStrtAddr + i2, (int)m_errVal));      //センサー値はfloat型で送る
+                                    bWriteU32Tmp = BitConverter.GetBytes(m_shareMemoryOn ? m_XL.MemLAGetS(iQueryStrtAddr + i2, (int)m_errVal) : getAnaSingle(iQueryStrtAddr + i2));      //センサー値はfloat型で送る
                                 }
 
                                 if (m_comSet.ModbusByteorder == 2)
@@ -1796,8 +1808,8 @@ namespace Https2Modbus
 
                     int sendSize = writeBuffSize + iBitSize;
                     Array.Resize(ref bWriteBuff, sendSize);
-                    bWriteBuff[0] = 0x00;  //送信
-                    bWriteBuff[1] = 0x00;
+                    bWriteBuff[0] = bRcvBuff[0];  //送信 トランザクションIDは要求のまま返す
+                    bWriteBuff[1] = bRcvBuff[1];
                     bWriteBuff[2] = 0x00;
                     bWriteBuff[3] = 0x00;
                     bWriteBuff[4] = 0x00;
@@ -1843,6 +1855,7 @@ namespace Https2Modbus
 
                 try
                 {
+                    lock (m_modbuslist)
                     m_modbuslist.Remove(remoteIP);
                     m_dispModbusConnectCnt = m_modbuslist.Count;
                 }
@@ -1865,6 +1878,10 @@ namespace Https2Modbus
                 {
                     g_log.WriteTraceLog("[ERR] " + MethodBase.GetCurrentMethod().Name, ex);
                 }
+            }
+            finally
+            {
+                if (o != null) ((TcpClient)o).Close();
             }
             return;
         }
