@@ -39,6 +39,7 @@ Public Class Cls_HttpPUSHLOG
                 Client.Timeout = System.TimeSpan.FromSeconds(5000)
                 '비동기 메세지 요청 
                 Dim response = Await Client.SendAsync(message)
+                If response.StatusCode <> Net.HttpStatusCode.OK Then Return "[ERR] " & response.StatusCode.ToString()
                 Dim strResult = response.Content.ReadAsStringAsync().Result
                 Return strResult
             Catch ex As Exception

@@ -169,7 +169,7 @@ Public Class Frm_Main
             ' gateway IDs unique makes both lists sort the same way, so an index in View also
             ' finds the matching full entry in Val.
             If _
-                Me.LBox_PL_CloudList_Val.Items.Item(i).ToString().IndexOf(gatewayId) >=
+                Me.LBox_PL_CloudList_Val.Items.Item(i).ToString().IndexOf(" " + gatewayId + " , ") >=
                 0 Then
                 MsgBox("入力したgatewayIdは既に登録済みです。",
                        MsgBoxStyle.Exclamation, TITLE)
@@ -350,6 +350,7 @@ Public Class Frm_Main
         ' ignores case.
         For i As Integer = 1 To ARR_CLOUD_TYPE.Count - 1
             If cldType.ToLower = ARR_CLOUD_TYPE(i).ToLower Then
+                cldType = ARR_CLOUD_TYPE(i)
                 blCloudType = True
                 Exit For
             End If

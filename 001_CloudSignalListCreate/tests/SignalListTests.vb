@@ -326,7 +326,7 @@ Public Class CloudClientTests
             Dim cld As New Cls_HttpPUSHLOG With {.Url = srv.Url & "V1/", .gatewayId = "100000000000001", .key = "abc1", .ProxyUrl = ""}
             Assert.Contains("""triggers""", Await cld.GetTriggerData())
             cld.key = "bad"
-            Assert.Contains("Unauthorized", Await cld.GetTriggerData())
+            Assert.Equal("[ERR] Unauthorized", Await cld.GetTriggerData())
             cld.Url = "http://127.0.0.1:1/"
             Assert.StartsWith("[ERR] ", Await cld.GetTriggerData())
         End Using

@@ -94,7 +94,7 @@ Partial Public Class FrmSub
         Catch ex As Exception
         End Try
 
-        For i = 0 To DGViewMA.Rows.Count - 1
+        For i = DGViewMA.Rows.Count - 1 To 0 Step -1
             If IsNothing(DGViewMA.Rows(i).Cells(0).Value) Then
                 DGViewMA.Rows.RemoveAt(i)
             End If
@@ -120,7 +120,7 @@ Partial Public Class FrmSub
         Catch ex As Exception
         End Try
 
-        For i = 0 To DGViewMD.Rows.Count - 1
+        For i = DGViewMD.Rows.Count - 1 To 0 Step -1
             If IsNothing(DGViewMD.Rows(i).Cells(0).Value) Then
                 DGViewMD.Rows.RemoveAt(i)
             End If
@@ -209,7 +209,7 @@ Partial Public Class FrmSub
                 'ピクセル幅設定
                 .Columns(i).Width = CInt(ARR_HEDSIZE_M(i))
 
-                If i = 1 And i = 2 And i = 3 Then '拡張プロパティを設定
+                If i = 1 Or i = 2 Or i = 3 Then '拡張プロパティを設定
                     .Columns(i).AutoSizeMode = DataGridViewAutoSizeColumnMode.AllCellsExceptHeader
                 ElseIf i = .ColumnCount - 1 Then
                     .Columns(i).AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill
@@ -395,6 +395,7 @@ Partial Public Class FrmSub
                                     If IgnLst.IndexOf(DNum) < 0 Then
                                         IgnLst.Add(DNum)
                                     End If
+                                    DupliFlg = True 'アドレス範囲外の警告用フラグ
                                     Continue For
                                 End If
 
@@ -402,6 +403,7 @@ Partial Public Class FrmSub
                                 If IgnLst.IndexOf(DNum) < 0 Then
                                     IgnLst.Add(DNum)
                                 End If
+                                DupliFlg = True 'アドレス範囲外の警告用フラグ
                                 Continue For
                             End If
 
@@ -524,6 +526,7 @@ Partial Public Class FrmSub
                         '正常処理上限数以上の場合=除外処理カウント
                         'データ処理 上限からオーバーする場合=除外処理カウント
                         If .Rows.Count >= 1000 Then
+                            DupliFlg = True '上限数超過の警告用フラグ
                             If DupliLst.IndexOf(str) < 0 Then
                                 DupliLst.Add(str)
                             End If

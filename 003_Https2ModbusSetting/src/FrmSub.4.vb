@@ -41,13 +41,13 @@ Partial Public Class FrmSub
     Private Sub DGViewC_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DGViewC.CellEndEdit
         Dim oGrid As DataGridView = DGViewC
         Dim mtmpindex As Integer = DGViewC.SelectedRows.Item(0).Index
+        CharRemove(DGViewC, e)
         ' Only a value with exactly one hyphen fills the tag and category columns, e.g. "ABC-12"
-        ' gives "ABC" and "12"; forbidden characters are removed only in that case.
+        ' gives "ABC" and "12".
         Dim sRet() As String = Split(CType(oGrid(0, mtmpindex).Value, String), "-")
         If (UBound(sRet) = 1) Then
             oGrid(5, mtmpindex).Value = sRet(0)
             oGrid(6, mtmpindex).Value = sRet(1)
-            CharRemove(DGViewC, e)
         End If
     End Sub
 
@@ -265,7 +265,7 @@ Partial Public Class FrmSub
             Dim sFileName As String = System.IO.Path.GetFileNameWithoutExtension(Environment.GetCommandLineArgs()(0))
             Dim sFullexePath As String = System.Reflection.Assembly.GetExecutingAssembly().Location
             If (sFullexePath.IndexOf("vshost") > 0) Then
-                sFileName = sFullexePath.Replace(".vshost", "") + ".ini"
+                sFileName = IO.Path.GetFileNameWithoutExtension(sFullexePath.Replace(".vshost", "")) + ".ini"
             Else
                 ' The INI file takes the executable's name with an .ini extension and is looked
                 ' for in the program folder.

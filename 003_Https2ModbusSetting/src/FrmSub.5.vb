@@ -532,11 +532,6 @@ Partial Public Class FrmSub
                                 Else
                                     If sNGDeviceA.IndexOf(nDevice) < 0 Then
                                         sNGDeviceA.Add(nDevice)
-                                        ' The first time a start number turns out to be a
-                                        ' duplicate, the row's second number is not checked. If
-                                        ' the same start repeats again after that, its start+1 is
-                                        ' checked as usual.
-                                        Continue For
                                     End If
                                 End If
 

@@ -461,9 +461,7 @@ Partial Public Class FrmSub
                 Dim K As String = TBox_Etc5.Text.Trim               'キーセット
                 '既設定か
                 For i = 0 To LBox_CloudList_Val.Items.Count - 1
-                    ' Any item containing P anywhere, including inside its key, counts as already
-                    ' registered. An empty P matches every item.
-                    If LBox_CloudList_Val.Items(i).ToString.IndexOf(P) >= 0 Then
+                    If LBox_CloudList_Val.Items(i).ToString.IndexOf(" " & P & " , ") >= 0 Then
                         MsgBox("入力したgatewayIdは既に登録済みです。", MsgBoxStyle.Exclamation, APP_NAME)
                         Return
                     End If

@@ -70,7 +70,15 @@ Public Class Frm_ChangePw
             Exit Sub
         End If
 
-        ' Two empty entries also match, so an empty new password is stored.
+        If (Me.Txb_NewPW.Text = "") Then
+            MsgBox(ERR_MSG_NEWPW, MsgBoxStyle.Critical, ERR_TITLE)
+            Exit Sub
+        End If
+        If (Me.Txb_ReNewPW.Text = "") Then
+            MsgBox(ERR_MSG_RENEWPW, MsgBoxStyle.Critical, ERR_TITLE)
+            Exit Sub
+        End If
+
         If (Me.Txb_NewPW.Text <> Me.Txb_ReNewPW.Text) Then
             MsgBox(ERR_MSG_NEWDIFF, MsgBoxStyle.Critical, ERR_TITLE)
             Exit Sub

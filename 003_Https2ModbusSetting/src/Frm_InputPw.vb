@@ -97,7 +97,7 @@ Public Class Frm_InputPw
         Dim IntrptInitializePWForm As New Frm_InitializePw
 
         '別フォームパスワードリセットフォーム起動　表示
-        If Frm_ResetPw.ShowDialog <> Windows.Forms.DialogResult.Cancel Then
+        If IntrptResetForm.ShowDialog <> Windows.Forms.DialogResult.Cancel Then
             ' The password is replaced only when neither the reset dialog nor the new-password
             ' dialog is cancelled.
             If IntrptInitializePWForm.ShowDialog <> Windows.Forms.DialogResult.Cancel Then
@@ -107,6 +107,8 @@ Public Class Frm_InputPw
                 Me.DialogResult = System.Windows.Forms.DialogResult.OK
             End If
         End If
+        IntrptResetForm.Dispose()
+        IntrptInitializePWForm.Dispose()
 
     End Sub
 End Class

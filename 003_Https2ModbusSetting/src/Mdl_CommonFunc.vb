@@ -53,7 +53,7 @@ Public Module Mdl_CommonFunc
                 SelectFile = ""
             End If
 
-            Dim ofdlg As New OpenFileDialog()
+            Using ofdlg As New OpenFileDialog()
             ofdlg.FileName = SelectFile
             ' An empty path or a bare file name gives an empty directory here, so the dialog opens
             ' in the folder of the executable.
@@ -73,6 +73,7 @@ Public Module Mdl_CommonFunc
                 FileFullPath = ofdlg.FileName
                 Return True
             End If
+            End Using
         Catch ex As Exception
         End Try
         Return False
@@ -184,9 +185,8 @@ Public Module Mdl_CommonFunc
                 ' Keys continue from the current count, so entries are appended after anything
                 ' already in FileList.
                 FileList.Add(FileList.Count, fd)
-                ' The check runs after the add, so a list that starts empty ends with at most
-                ' MaxCount + 1 entries.
-                If FileList.Count > MaxCount Then
+                ' A list that starts empty ends with at most MaxCount entries.
+                If FileList.Count >= MaxCount Then
                     Exit For
                 End If
             Next
@@ -256,7 +256,7 @@ Public Module Mdl_CommonFunc
         IniFileName = System.IO.Path.GetFileNameWithoutExtension(System.Environment.GetCommandLineArgs()(0))
         Dim strAppName As String = Assembly.GetExecutingAssembly().Location
         If strAppName.IndexOf("vshost") > 0 Then
-            IniFileName = strAppName.Replace(".vshost", "") & ".ini"
+            IniFileName = System.IO.Path.GetFileNameWithoutExtension(strAppName.Replace(".vshost", "")) & ".ini"
         Else
             IniFileName = System.IO.Path.GetFileNameWithoutExtension(strAppName) & ".ini"
         End If
@@ -294,7 +294,7 @@ Public Module Mdl_CommonFunc
         IniFileName = System.IO.Path.GetFileNameWithoutExtension(System.Environment.GetCommandLineArgs()(0))
         Dim strAppName As String = Assembly.GetExecutingAssembly().Location
         If strAppName.IndexOf("vshost") > 0 Then
-            IniFileName = strAppName.Replace(".vshost", "") & ".ini"
+            IniFileName = System.IO.Path.GetFileNameWithoutExtension(strAppName.Replace(".vshost", "")) & ".ini"
         Else
             IniFileName = System.IO.Path.GetFileNameWithoutExtension(strAppName) & ".ini"
         End If

@@ -28,7 +28,7 @@ Public Module Mdl_Ini
             ByVal lpApplicationName As String, _
             ByVal lpKeyName As String, _
             ByVal lpString As String, _
-            ByVal lpFileName As String) As Long
+            ByVal lpFileName As String) As Integer
         End Function
 
     End Class

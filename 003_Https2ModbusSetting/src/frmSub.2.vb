@@ -163,7 +163,7 @@ Partial Public Class FrmSub
     Private Sub Btn_LoadModbus_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         If MsgBox("Modbus信号リストを読込みますか？", MsgBoxStyle.YesNo, APP_NAME) <> MsgBoxResult.No Then
             ReLoad_M_A("")
-            ' Only the analog list is reloaded here, but both collations run afterwards.
+            ReLoad_M_D("")
             CollationListA()
             CollationListD()
             If g_LogNo <> 0 Then

@@ -51,7 +51,7 @@ Public Class Frm_ResetPw
         Dim executeLocation As String = Reflection.Assembly.GetExecutingAssembly.Location
         If executeLocation.IndexOf("vshost") > 0 Then
             'Visual Studioからデバッグ実行されている場合の戻り値は"元の実行ファイル名.vshost.exe"になります。
-            FileName = executeLocation.Replace(".vshost", "") & ".ini"
+            FileName = System.IO.Path.GetFileNameWithoutExtension(executeLocation.Replace(".vshost", "")) & ".ini"
         Else
             FileName = System.IO.Path.GetFileNameWithoutExtension(executeLocation) & ".ini"
         End If

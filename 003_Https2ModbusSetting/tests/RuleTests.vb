@@ -138,7 +138,7 @@ Public Class GatewayLinkTests
                     c.GetStream().Write({0, 1, 0, 0, 0, 6, 1, 3, 0, 0, 0, 4}, 0, 12)
                     Dim answer(99) As Byte
                     Assert.Equal(17, c.GetStream().Read(answer, 0, 100))
-                    Assert.Equal({0, 0, 0, 0, 0, 11, 1, 3, 8}, answer.Take(9).Select(Function(b) CInt(b)))
+                    Assert.Equal({0, 1, 0, 0, 0, 11, 1, 3, 8}, answer.Take(9).Select(Function(b) CInt(b)))
                 End Using
                 Assert.Equal(2, log().Split({vbLf}, StringSplitOptions.None).Count(Function(l) l.Contains("通信設定ファイル読込み開始")))
             End Using

@@ -56,12 +56,14 @@ Public Class SettingToolTests
                 dlg.Txb_OldPW.Text = "bad"
                 dlg.Btn_OK.PerformClick()
                 dlg.Txb_OldPW.Text = ""
+                dlg.Btn_OK.PerformClick()                    ' no new password
                 dlg.Txb_NewPW.Text = "new1"
                 dlg.Txb_ReNewPW.Text = "new1"
                 dlg.Btn_OK.PerformClick()
             End Sub)
         Assert.Contains("[古いパスワード]が誤っています", msgs(0))
-        Assert.Equal("パスワードの設定を完了しました。", msgs(1))
+        Assert.Equal("[新しいパスワード]を入力してください。", msgs(1))
+        Assert.Equal("パスワードの設定を完了しました。", msgs(2))
         Assert.Equal("new1", frm.Password)
     End Sub
 
@@ -118,9 +120,10 @@ Public Class SettingToolTests
         frm.TabControl.SelectedTab = frm.TabPage2
         frm.Btn_Dladd.PerformClick()
         Assert.Equal("(2件)", frm.Lbl_DMax.Text)
-        File.WriteAllText(files.F("import.csv"), "#No" & vbCrLf & "7,Alarm,0,1,D1-6,," & vbCrLf & "8,Stop,0,1,,," & vbCrLf, SJIS)
-        Dialogs.Run(Sub() frm.Btn_Mimport.PerformClick(), other:=Sub(f) ChooseFile(f, files.F("import.csv")))
+        File.WriteAllText(files.F("import.csv"), "#No" & vbCrLf & "7,Alarm,0,1,D1-6,," & vbCrLf & "8,Stop,0,1,,," & vbCrLf & "10000,Far,0,1,,," & vbCrLf, SJIS)
+        msgs = Dialogs.Run(Sub() frm.Btn_Mimport.PerformClick(), other:=Sub(f) ChooseFile(f, files.F("import.csv")))
         Assert.Equal(("(2件)", "Alarm", "運転"), (frm.Lbl_DMax.Text, frm.DGViewMD.Rows(0).Cells(1).Value, frm.DGViewMD.Rows(0).Cells(5).Value))
+        Assert.EndsWith("除外されたデバイス番号=10000", msgs.Single())
     End Sub
 
     <Fact>
@@ -136,10 +139,23 @@ Public Class SettingToolTests
         Assert.Equal({"D2", "9"}, {frm.DGViewC.Rows(3).Cells(5).Value, frm.DGViewC.Rows(3).Cells(6).Value})
         frm.Btn_Cdel.PerformClick()
         Assert.Equal("(3件)", frm.Lbl_CCount.Text)
+        frm.DGViewC.CurrentCell = frm.DGViewC.Rows(0).Cells(1)
+        frm.DGViewC.BeginEdit(True)
+        frm.DGViewC.EditingControl.Text = "Level,Low"
+        Assert.Contains("使用できない文字を除去します", Dialogs.Run(Sub() frm.DGViewC.EndEdit()).Single())
+        Assert.Equal("LevelLow", frm.DGViewC.Rows(0).Cells(1).Value)
 
-        File.WriteAllText(files.F("cloud.csv"), "#CID,Name" & vbCrLf & "D3-1,Level,Tank,t,c,D3,1" & vbCrLf, SJIS)
-        Dialogs.Run(Sub() frm.Btn_Cimport.PerformClick(), other:=Sub(f) ChooseFile(f, files.F("cloud.csv")))
-        Assert.Equal(("(1件)", "D3-1"), (frm.Lbl_CCount.Text, frm.DGViewC.Rows(0).Cells(0).Value))
+        ' Modbus rows without a number are dropped at the collation after the import; over 1000
+        ' cloud rows are cut with a warning
+        For Each b In {frm.Btn_Aladd, frm.Btn_Aladd, frm.Btn_Dladd, frm.Btn_Dladd}
+            b.PerformClick()
+        Next
+        File.WriteAllText(files.F("cloud.csv"), "#CID,Name" & vbCrLf & "D3-1,Level,Tank,t,c,D3,1" & vbCrLf &
+                          String.Concat(Enumerable.Range(1, 1000).Select(Function(n) "X-" & n & ",N,,,,X," & n & vbCrLf)), SJIS)
+        Dim msgs = Dialogs.Run(Sub() frm.Btn_Cimport.PerformClick(), other:=Sub(f) ChooseFile(f, files.F("cloud.csv")))
+        Assert.Equal(("(1000件)", "D3-1"), (frm.Lbl_CCount.Text, frm.DGViewC.Rows(0).Cells(0).Value))
+        Assert.EndsWith("除外されたCID=X-1000", msgs.Single())
+        Assert.Equal((2, 1), (frm.DGViewMA.Rows.Count, frm.DGViewMD.Rows.Count))
     End Sub
 
     <Fact>
