@@ -15,7 +15,7 @@ Public Class LocalServer
         l.Start()
         Url = "http://127.0.0.1:" & CType(l.LocalEndpoint, IPEndPoint).Port & "/"
         l.Stop()
-        listener.Prefixes.Add(Url)
+        listener.Prefixes.Add(Url.Replace("127.0.0.1", "+"))             ' a proxy's requests name other hosts
         listener.Start()
         Dim t As New Threading.Thread(
             Sub()
@@ -44,53 +44,6 @@ Public Class LocalServer
     End Sub
 End Class
 
-''' <summary>A local HTTP proxy: refuses a request without the expected Proxy-Authorization, passes the others on to the cloud at target.</summary>
-Public Class AuthProxy
-    Implements IDisposable
-    Public ReadOnly Port As Integer
-    Private ReadOnly listener As New TcpListener(IPAddress.Loopback, 0)
-
-    Public Sub New(userPass As String, target As String)
-        listener.Start()
-        Port = CType(listener.LocalEndpoint, IPEndPoint).Port
-        Dim t As New Threading.Thread(
-            Sub()
-                While True
-                    Try
-                        Using c = listener.AcceptTcpClient(), s = c.GetStream()
-                            Dim r As New StreamReader(s)
-                            Dim url As String = r.ReadLine().Split(" "c)(1)
-                            Dim head As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
-                            Dim line As String = r.ReadLine()
-                            While line <> ""
-                                head(line.Split(":"c)(0)) = line.Substring(line.IndexOf(":") + 1).Trim()
-                                line = r.ReadLine()
-                            End While
-                            Dim status As String = "407 Proxy Authentication Required", body As String = ""
-                            If head.ContainsKey("Proxy-Authorization") AndAlso head("Proxy-Authorization") = "Basic " & Convert.ToBase64String(Encoding.ASCII.GetBytes(userPass)) Then
-                                Dim wc As New WebClient()
-                                wc.Headers("X-Pushlog-API-Key") = head("X-Pushlog-API-Key")
-                                status = "200 OK"
-                                body = wc.DownloadString(target & New Uri(url).PathAndQuery.TrimStart("/"c))
-                            End If
-                            Dim data As Byte() = Encoding.UTF8.GetBytes("HTTP/1.1 " & status & vbCrLf & "Proxy-Authenticate: Basic realm=""p""" & vbCrLf & "Connection: close" & vbCrLf &
-                                                                        "Content-Length: " & Encoding.UTF8.GetByteCount(body) & vbCrLf & vbCrLf & body)
-                            s.Write(data, 0, data.Length)
-                        End Using
-                    Catch ex As Exception
-                        Return
-                    End Try
-                End While
-            End Sub)
-        t.IsBackground = True
-        t.Start()
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        listener.Stop()
-    End Sub
-End Class
-
 ''' <summary>Answers as the MMCloud/Y's-Cloud and PUSHLOG services do, for the clients' tests.</summary>
 Public Module FakeClouds
     Public Function MMCloud() As LocalServer
@@ -114,6 +67,21 @@ Public Module FakeClouds
                 Return "{""status"":""success"",""data"":[{""default_profile"":{""mst_command"":[{""mst_data_point"":[" &
                        "{""sid"":""11"",""data_point_name"":""Temp"",""data_point_cd"":""T1"",""data_type"":""03""}," &
                        "{""sid"":""12"",""data_point_name"":""Label"",""data_point_cd"":""L1"",""data_type"":""05""}]}]}}]}"
+            End Function)
+    End Function
+
+    ''' <summary>A proxy: refuses a request without Proxy-Authorization for userPass, passes the others on to the cloud at target.</summary>
+    Public Function AuthProxy(userPass As String, target As String) As LocalServer
+        Return New LocalServer(
+            Function(req, body, res)
+                If req.Headers("Proxy-Authorization") <> "Basic " & Convert.ToBase64String(Encoding.ASCII.GetBytes(userPass)) Then
+                    res.StatusCode = 407
+                    res.AddHeader("Proxy-Authenticate", "Basic realm=""p""")
+                    Return ""
+                End If
+                Dim wc As New WebClient()
+                wc.Headers("X-Pushlog-API-Key") = req.Headers("X-Pushlog-API-Key")
+                Return wc.DownloadString(target & req.Url.PathAndQuery.TrimStart("/"c))
             End Function)
     End Function
 
@@ -260,13 +228,13 @@ Public Class SignalListTests
         Assert.Equal("D101", rows(2)(5))
 
         ' through a proxy that asks for the user and password typed in the form
-        Using srv = FakeClouds.Pushlog(), proxy As New AuthProxy("pu:pp", srv.Url)
+        Using srv = FakeClouds.Pushlog(), proxy = FakeClouds.AuthProxy("pu:pp", srv.Url)
             frm.TBox_PL_Url.Text = "http://pushlog.test/V1/"
             frm.LBox_PL_CloudList_Val.Items.RemoveAt(1)
             frm.TBox_Path.Text = dir & "\px.csv"
             frm.CBox_Proxy.Checked = True
             frm.TBox_ProxyUrl.Text = "127.0.0.1"
-            frm.TBox_ProxyPort.Text = CStr(proxy.Port)
+            frm.TBox_ProxyPort.Text = CStr(New Uri(proxy.Url).Port)
             frm.TBox_ProxyUser.Text = "pu"
             frm.TBox_ProxyPass.Text = "pp"
             Assert.Equal({"信号リストを作成しました。"}, Run())
@@ -278,15 +246,11 @@ Public Class SignalListTests
     Public Sub C6_CloseEndsTheProgram()
         Dim bin As String = Path.GetDirectoryName(GetType(Frm_Main).Assembly.Location)
         Dim psi As New ProcessStartInfo("mono", "CloudSignalListCreate.exe") With {.WorkingDirectory = bin, .UseShellExecute = False}
+        Dim known As New List(Of String)(Windows("Cloud Socket Q"))
         Dim p As Process = Process.Start(psi)
         Try
-            Dim win As String = ""
-            Dim sw = Stopwatch.StartNew()
-            While win = "" AndAlso sw.Elapsed.TotalSeconds < 30
-                Threading.Thread.Sleep(300)
-                win = Xdotool("search --onlyvisible --name ""Cloud Socket Q""").Trim()
-            End While
-            Assert.NotEqual("", win)
+            Dim win As String = NewWindow("Cloud Socket Q", known)
+            Assert.NotNull(win)
             Threading.Thread.Sleep(1000)
             ' where 閉じる lies in the same form here, as the same program lays it out
             Dim at As Drawing.Point = frm.PointToClient(frm.Btn_Close.PointToScreen(New Drawing.Point(frm.Btn_Close.Width \ 2, frm.Btn_Close.Height \ 2)))

@@ -253,24 +253,14 @@ Public Class SettingToolTests
         File.Delete(files.F("Https2ModbusSetting.log"))
         Dim psi As New ProcessStartInfo("mono", "Https2ModbusSetting.exe") With {.WorkingDirectory = files.Dir, .UseShellExecute = False}
         psi.EnvironmentVariables("MONO_IOMAP") = "all"
-        Dim windows = Function() Xdotool("search --onlyvisible --name ""^Cloud Socket Q """).Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
-        Dim known As New List(Of String)(windows())       ' this test's own form has the same title
-        Dim win = Function() As String
-                      Dim sw = Stopwatch.StartNew()
-                      Dim w As String = Nothing
-                      While w Is Nothing AndAlso sw.Elapsed.TotalSeconds < 30
-                          Threading.Thread.Sleep(300)
-                          w = windows().FirstOrDefault(Function(l) Not known.Contains(l))
-                      End While
-                      known.Add(w)
-                      Return w
-                  End Function
+        Dim title As String = "^Cloud Socket Q "
+        Dim known As New List(Of String)(Windows(title))   ' this test's own form has the same title
         Dim p As Process = Process.Start(psi)
         Try
-            win()
+            NewWindow(title, known)
             Threading.Thread.Sleep(1000)
             Xdotool("key Return")                           ' the password reads back empty
-            Dim main As String = win()
+            Dim main As String = NewWindow(title, known)
             Threading.Thread.Sleep(1000)
             Dim at As Drawing.Point = frm.PointToClient(frm.Btn_End.PointToScreen(New Drawing.Point(frm.Btn_End.Width \ 2, frm.Btn_End.Height \ 2)))
             Xdotool("mousemove --window " & main & " " & at.X & " " & at.Y & " click 1")

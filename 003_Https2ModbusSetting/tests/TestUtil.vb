@@ -81,6 +81,23 @@ Public Module Dialogs
         Return out
     End Function
 
+    ''' <summary>The visible windows whose title matches name.</summary>
+    Public Function Windows(name As String) As String()
+        Return Xdotool("search --onlyvisible --name """ & name & """").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+    End Function
+
+    ''' <summary>Waits up to 30 s for a window titled name that is not in known, adds it there and returns it (Nothing when none comes).</summary>
+    Public Function NewWindow(name As String, known As List(Of String)) As String
+        Dim sw = Stopwatch.StartNew()
+        Dim w As String = Nothing
+        While w Is Nothing AndAlso sw.Elapsed.TotalSeconds < 30
+            Thread.Sleep(300)
+            w = Windows(name).FirstOrDefault(Function(l) Not known.Contains(l))
+        End While
+        known.Add(w)
+        Return w
+    End Function
+
     Public Function TempDir() As String
         Dim d As String = Path.Combine(Path.GetTempPath(), "h2ms-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(d)
