@@ -3,7 +3,7 @@ using System;
 public class Cls_ComSet
 {
     public string DispTitle = "";
-    public bool CleanOnUpdata = false;
+    public bool CleanOnUpdate = false;
     public int DebugLog = 0;
 
     public string CloudType = "";
@@ -17,7 +17,7 @@ public class Cls_ComSet
     public string CloudProxyUser = "";
     public string CloudProxyPassword = "";
     public string[] CloudArray = new string[] { "", "", "", "", "", "", "", "" };   //C1～C8
-    public int ReuestMax = 20;
+    public int RequestMax = 20;
 
     public string ModbusIP = "";
     public int ModbusPort = 0;

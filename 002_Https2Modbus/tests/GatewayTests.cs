@@ -18,7 +18,7 @@ public class GatewayFixture : IDisposable
     public GatewayFixture()
     {
         Frm.g_log = new LogFile();
-        var mem = Priv.Get<Cls_Mem>(Frm, "m_XL");
+        var mem = Priv.Get<Cls_Mem>(Frm, "m_shareMem");
         mem.MemCreateOrOpen("A" + Guid.NewGuid().ToString("N"), 10000, "D" + Guid.NewGuid().ToString("N"), 10000);
         Priv.Set(Frm, "m_shareMemoryOn", true);
     }
@@ -34,7 +34,7 @@ public class GatewayFixture : IDisposable
     }
 
     public Cls_ComSet ComSet => Priv.Get<Cls_ComSet>(Frm, "m_comSet");
-    internal Cls_Mem Mem => Priv.Get<Cls_Mem>(Frm, "m_XL");
+    internal Cls_Mem Mem => Priv.Get<Cls_Mem>(Frm, "m_shareMem");
 
     public void Dispose() => Frm.Dispose();
 }
@@ -52,7 +52,7 @@ public class GatewayTests : IClassFixture<GatewayFixture>
             new[] { ",2,1,2,,CA,k1,k2,k3,k4" },
             "IP=127.0.0.1\r\nPort=1502\r\nByteOrder=2\r\nFilterOn=1\r\nFilterIP=10.0.0.1, 10.0.0.2"));
         var c = f.ComSet;
-        Assert.Equal(("PUSHLOG", 60, 20), (c.CloudType, c.CloudCycle_Sec, c.ReuestMax));
+        Assert.Equal(("PUSHLOG", 60, 20), (c.CloudType, c.CloudCycle_Sec, c.RequestMax));
         Assert.Equal((1502, 2, 1, "10.0.0.1,10.0.0.2,"), (c.ModbusPort, c.ModbusByteorder, c.ModbusFilterOn, c.ModbusFilterIP));
 
         var listA = Priv.Get<SortedList<int, Cls_Signal>>(f.Frm, "m_listA");

@@ -34,7 +34,7 @@ namespace Https2Modbus
 
         private static Cls_License m_L = new Cls_License();
 
-        private static Cls_Mem m_XL = new Cls_Mem();
+        private static Cls_Mem m_shareMem = new Cls_Mem();
         private static int LOCAL_MEM_SIZE = 10000;
         private static double[] m_memA =new double[LOCAL_MEM_SIZE];
         private static Int16[] m_memD = new Int16[LOCAL_MEM_SIZE];
@@ -214,9 +214,9 @@ namespace Https2Modbus
             }
             lbl_MConnectCnt.Text = m_dispModbusConnectCnt.ToString();
 
-            if (this.Text != m_title.ToString())
+            if (this.Text != m_title)
             {
-                this.Text = m_title.ToString();
+                this.Text = m_title;
             }
 
             Application.DoEvents();
@@ -232,17 +232,17 @@ namespace Https2Modbus
                 //フルパス
                 m_inifilepath = iniPath + "\\" + iniFile;
 
-                string seizon = "System";
-                int.TryParse(objIni.GetValue(seizon, "ShareMemorySizeA", "10000"), out int iSizeA);
-                string memoryNameA = objIni.GetValue(seizon, "ShareMemoryNameA", "XLA");
-                int.TryParse(objIni.GetValue(seizon, "ShareMemorySizeD", "10000"), out int iSizeD);
-                string memoryNameD = objIni.GetValue(seizon, "ShareMemoryNameD", "XLD");
+                string section = "System";
+                int.TryParse(objIni.GetValue(section, "ShareMemorySizeA", "10000"), out int iSizeA);
+                string memoryNameA = objIni.GetValue(section, "ShareMemoryNameA", "XLA");
+                int.TryParse(objIni.GetValue(section, "ShareMemorySizeD", "10000"), out int iSizeD);
+                string memoryNameD = objIni.GetValue(section, "ShareMemoryNameD", "XLD");
 
-                int.TryParse(objIni.GetValue(seizon, "MoniCycleMSec", "1000"), out m_moniCycleMSec);    //スレッドからの正常性監視周期[ms]
-                float.TryParse(objIni.GetValue(seizon, "ErrVal", "0"), out m_errVal);    //演算エラー時の代替データ
-                int.TryParse(objIni.GetValue(seizon, "Debug", "0"), out m_debug);    //デバッグログ出力 BIT0=Set BIT1=Get BIT2=受信データ BIT3=受信データParse
+                int.TryParse(objIni.GetValue(section, "MoniCycleMSec", "1000"), out m_moniCycleMSec);    //スレッドからの正常性監視周期[ms]
+                float.TryParse(objIni.GetValue(section, "ErrVal", "0"), out m_errVal);    //演算エラー時の代替データ
+                int.TryParse(objIni.GetValue(section, "Debug", "0"), out m_debug);    //デバッグログ出力 BIT0=Set BIT1=Get BIT2=受信データ BIT3=受信データParse
 
-                int.TryParse(objIni.GetValue(seizon, "LicInform", "0"), out m_LicInform);    //ライセンス通知 0=10,20日ごと,30日前に通知 1=30日前に通知
+                int.TryParse(objIni.GetValue(section, "LicInform", "0"), out m_LicInform);    //ライセンス通知 0=10,20日ごと,30日前に通知 1=30日前に通知
 
                 //今のところ初回のみ、演算値からアナログ変換済みデータの格納先共有メモリを確保
                 if (iSizeA == 0 || iSizeD == 0)
@@ -252,7 +252,7 @@ namespace Https2Modbus
                 else
                 {
                     m_shareMemoryOn = true;
-                    m_XL.MemCreateOrOpen(memoryNameA, iSizeA, memoryNameD, iSizeD);     //メモリ確定
+                    m_shareMem.MemCreateOrOpen(memoryNameA, iSizeA, memoryNameD, iSizeD);     //メモリ確定
                 }
 
                 //初期設定ファイルのフルパス
@@ -265,13 +265,13 @@ namespace Https2Modbus
 
             if (iType == 2)
             {
-                string seizon = "System";
+                string section = "System";
                 
-                int.TryParse(objIni.GetValue(seizon, "MoniCycleMSec", "1000"), out m_moniCycleMSec);    //スレッドからの正常性監視周期[ms]
-                float.TryParse(objIni.GetValue(seizon, "ErrVal", "0"), out m_errVal);    //演算エラー時の代替データ
-                int.TryParse(objIni.GetValue(seizon, "Debug", "0"), out m_debug);    //デバッグログ出力 BIT0=Set BIT1=Get BIT2=受信データ BIT3=受信データParse
+                int.TryParse(objIni.GetValue(section, "MoniCycleMSec", "1000"), out m_moniCycleMSec);    //スレッドからの正常性監視周期[ms]
+                float.TryParse(objIni.GetValue(section, "ErrVal", "0"), out m_errVal);    //演算エラー時の代替データ
+                int.TryParse(objIni.GetValue(section, "Debug", "0"), out m_debug);    //デバッグログ出力 BIT0=Set BIT1=Get BIT2=受信データ BIT3=受信データParse
 
-                int.TryParse(objIni.GetValue(seizon, "LicInform", "0"), out m_LicInform);    //ライセンス通知 0=10,20日ごと,30日前に通知 1=30日前に通知
+                int.TryParse(objIni.GetValue(section, "LicInform", "0"), out m_LicInform);    //ライセンス通知 0=10,20日ごと,30日前に通知 1=30日前に通知
 
                 return true;
             }
@@ -310,58 +310,58 @@ namespace Https2Modbus
             try
             {
                 IniFile objIni = new IniFile(setFile);
-                string setAll = "System";
-                m_comSet.DispTitle = objIni.GetValue(setAll, "DispTitle", "Cloud Socket Q").Trim();
+                string sectionSystem = "System";
+                m_comSet.DispTitle = objIni.GetValue(sectionSystem, "DispTitle", "Cloud Socket Q").Trim();
                 if (m_comSet.DispTitle == "") m_comSet.DispTitle = "Cloud Socket Q";
                 m_title = m_comSet.DispTitle;
 
-                string set001 = objIni.GetValue(setAll, "CleanOnUpdate", "0");
-                if (set001 == "1")
+                string cleanOnUpdate = objIni.GetValue(sectionSystem, "CleanOnUpdate", "0");
+                if (cleanOnUpdate == "1")
                 {
-                    m_comSet.CleanOnUpdata = true;
+                    m_comSet.CleanOnUpdate = true;
                 }
                 else
                 {
-                    m_comSet.CleanOnUpdata = false;
+                    m_comSet.CleanOnUpdate = false;
                 }
 
                 m_comSet.DebugLog = m_debug;
 
-                string seizon = "";
+                string section = "";
 
-                seizon = "Cloud";
-                m_comSet.CloudType = objIni.GetValue(seizon, "Type", "");
+                section = "Cloud";
+                m_comSet.CloudType = objIni.GetValue(section, "Type", "");
                 if (m_comSet.CloudType == "")
                 {
                     g_log.WriteTraceLog("[WARNING] 通信設定ファイル からクラウドタイプが読み取れません。");
                 }
-                int.TryParse(objIni.GetValue(seizon, "Cycle_Sec", "0"), out m_comSet.CloudCycle_Sec);     //取得周期
-                int.TryParse(objIni.GetValue(seizon, "Offset_Sec", "0"), out m_comSet.CloudOffset_Sec);   //取得オフセット
-                m_comSet.CloudUrl = Cls_AES.Decrypt(objIni.GetValue(seizon, "URL", ""), setPath);           //取得URL
+                int.TryParse(objIni.GetValue(section, "Cycle_Sec", "0"), out m_comSet.CloudCycle_Sec);     //取得周期
+                int.TryParse(objIni.GetValue(section, "Offset_Sec", "0"), out m_comSet.CloudOffset_Sec);   //取得オフセット
+                m_comSet.CloudUrl = Cls_AES.Decrypt(objIni.GetValue(section, "URL", ""), setPath);           //取得URL
                 int iTmp = 0;
-                m_comSet.CloudUser = Cls_AES.Decrypt(objIni.GetValue(seizon, "User", ""), setPath);        //クラウドユーザ（共通）
-                m_comSet.CloudPassword = Cls_AES.Decrypt(objIni.GetValue(seizon, "Password", ""), setPath);    //クラウドパスワード（共通）
-                m_comSet.CloudProxyUrl = Cls_AES.Decrypt(objIni.GetValue(seizon, "ProxyUrl", ""), setPath);   //クラウド接続用プロキシURL
-                int.TryParse(Cls_AES.Decrypt(objIni.GetValue(seizon, "ProxyPort", ""), setPath), out iTmp); //クラウド接続用プロキシPort
+                m_comSet.CloudUser = Cls_AES.Decrypt(objIni.GetValue(section, "User", ""), setPath);        //クラウドユーザ（共通）
+                m_comSet.CloudPassword = Cls_AES.Decrypt(objIni.GetValue(section, "Password", ""), setPath);    //クラウドパスワード（共通）
+                m_comSet.CloudProxyUrl = Cls_AES.Decrypt(objIni.GetValue(section, "ProxyUrl", ""), setPath);   //クラウド接続用プロキシURL
+                int.TryParse(Cls_AES.Decrypt(objIni.GetValue(section, "ProxyPort", ""), setPath), out iTmp); //クラウド接続用プロキシPort
                 m_comSet.CloudProxyPort = iTmp;
-                m_comSet.CloudProxyUser = Cls_AES.Decrypt(objIni.GetValue(seizon, "ProxyUser", ""), setPath); //クラウド接続用プロキシユーザー
-                m_comSet.CloudProxyPassword = Cls_AES.Decrypt(objIni.GetValue(seizon, "ProxyPassword", ""), setPath); //クラウド接続用プロキシパスワード
-                m_comSet.CloudArray[0] = Cls_AES.Decrypt(objIni.GetValue(seizon, "C1", ""), setPath);       //クラウド個別項目
-                m_comSet.CloudArray[1] = Cls_AES.Decrypt(objIni.GetValue(seizon, "C2", ""), setPath);       //クラウド個別項目
-                m_comSet.CloudArray[2] = Cls_AES.Decrypt(objIni.GetValue(seizon, "C3", ""), setPath);       //クラウド個別項目
-                m_comSet.CloudArray[3] = Cls_AES.Decrypt(objIni.GetValue(seizon, "C4", ""), setPath);       //クラウド個別項目
-                m_comSet.CloudArray[4] = Cls_AES.Decrypt(objIni.GetValue(seizon, "C5", ""), setPath);       //クラウド個別項目
-                m_comSet.CloudArray[5] = Cls_AES.Decrypt(objIni.GetValue(seizon, "C6", ""), setPath);       //クラウド個別項目
-                m_comSet.CloudArray[6] = Cls_AES.Decrypt(objIni.GetValue(seizon, "C7", ""), setPath);       //クラウド個別項目
-                m_comSet.CloudArray[7] = Cls_AES.Decrypt(objIni.GetValue(seizon, "C8", ""), setPath);       //クラウド個別項目
-                int.TryParse(objIni.GetValue(seizon, "RequestMax", "20"), out m_comSet.ReuestMax);  //クラウドデータ要求最大点数制限
+                m_comSet.CloudProxyUser = Cls_AES.Decrypt(objIni.GetValue(section, "ProxyUser", ""), setPath); //クラウド接続用プロキシユーザー
+                m_comSet.CloudProxyPassword = Cls_AES.Decrypt(objIni.GetValue(section, "ProxyPassword", ""), setPath); //クラウド接続用プロキシパスワード
+                m_comSet.CloudArray[0] = Cls_AES.Decrypt(objIni.GetValue(section, "C1", ""), setPath);       //クラウド個別項目
+                m_comSet.CloudArray[1] = Cls_AES.Decrypt(objIni.GetValue(section, "C2", ""), setPath);       //クラウド個別項目
+                m_comSet.CloudArray[2] = Cls_AES.Decrypt(objIni.GetValue(section, "C3", ""), setPath);       //クラウド個別項目
+                m_comSet.CloudArray[3] = Cls_AES.Decrypt(objIni.GetValue(section, "C4", ""), setPath);       //クラウド個別項目
+                m_comSet.CloudArray[4] = Cls_AES.Decrypt(objIni.GetValue(section, "C5", ""), setPath);       //クラウド個別項目
+                m_comSet.CloudArray[5] = Cls_AES.Decrypt(objIni.GetValue(section, "C6", ""), setPath);       //クラウド個別項目
+                m_comSet.CloudArray[6] = Cls_AES.Decrypt(objIni.GetValue(section, "C7", ""), setPath);       //クラウド個別項目
+                m_comSet.CloudArray[7] = Cls_AES.Decrypt(objIni.GetValue(section, "C8", ""), setPath);       //クラウド個別項目
+                int.TryParse(objIni.GetValue(section, "RequestMax", "20"), out m_comSet.RequestMax);  //クラウドデータ要求最大点数制限
 
-                seizon = "Modbus";
-                m_comSet.ModbusIP = objIni.GetValue(seizon, "IP", "0");              //Modbusクライアント受付IP アドレス
-                int.TryParse(objIni.GetValue(seizon, "Port", "0"), out m_comSet.ModbusPort);                //同 ポート
-                int.TryParse(objIni.GetValue(seizon, "ByteOrder", "0"), out m_comSet.ModbusByteorder);//同 バイトオーダー(0=Big 1=Little 2=BigSwap
-                int.TryParse(objIni.GetValue(seizon, "FilterOn", "0"), out m_comSet.ModbusFilterOn);  //同 接続先フィルタ
-                m_comSet.ModbusFilterIP = objIni.GetValue(seizon, "FilterIP", "").Replace(" ", "");   //同 同
+                section = "Modbus";
+                m_comSet.ModbusIP = objIni.GetValue(section, "IP", "0");              //Modbusクライアント受付IP アドレス
+                int.TryParse(objIni.GetValue(section, "Port", "0"), out m_comSet.ModbusPort);                //同 ポート
+                int.TryParse(objIni.GetValue(section, "ByteOrder", "0"), out m_comSet.ModbusByteorder);//同 バイトオーダー(0=Big 1=Little 2=BigSwap
+                int.TryParse(objIni.GetValue(section, "FilterOn", "0"), out m_comSet.ModbusFilterOn);  //同 接続先フィルタ
+                m_comSet.ModbusFilterIP = objIni.GetValue(section, "FilterIP", "").Replace(" ", "");   //同 同
                 m_comSet.ModbusFilterIP = m_comSet.ModbusFilterIP + ",";   //同 同
 
                 m_listA.Clear();
@@ -375,17 +375,17 @@ namespace Https2Modbus
                 {
                     if (ids == 0)
                     {
-                        seizon = "SignalA";
+                        section = "SignalA";
                     }
                     else
                     {
-                        seizon = "SignalD";
+                        section = "SignalD";
                     }
-                    int.TryParse(objIni.GetValue(seizon, "MAX", "0"), out max);
+                    int.TryParse(objIni.GetValue(section, "MAX", "0"), out max);
                     for (int i = 1; i <= max; i++)
                     {
                         keyS = "Inf" + i.ToString();
-                        keyIds = objIni.GetValue(seizon, keyS, "");
+                        keyIds = objIni.GetValue(section, keyS, "");
                         if (keyIds == "" ) continue;
                         Cls_Signal listW = new Cls_Signal();
 
@@ -408,7 +408,7 @@ namespace Https2Modbus
                             }
                             else
                             {
-                                g_log.WriteTraceLog("[WARNING] 通信設定ファイル " + seizon + " 番号に重複有 = " + keyIds);
+                                g_log.WriteTraceLog("[WARNING] 通信設定ファイル " + section + " 番号に重複有 = " + keyIds);
                             }
                         }
                         else
@@ -419,7 +419,7 @@ namespace Https2Modbus
                             }
                             else
                             {
-                                g_log.WriteTraceLog("[WARNING] 通信設定ファイル " + seizon + " 番号に重複有 = " + keyIds);
+                                g_log.WriteTraceLog("[WARNING] 通信設定ファイル " + section + " 番号に重複有 = " + keyIds);
                             }
                         }
                     }
@@ -522,8 +522,7 @@ namespace Https2Modbus
                                 i32 = (uint)m_errVal;
                             }
                         }
-                        uint ii32 = (uint)i32;
-                        m_XL.MemLASet(no, ii32);
+                        m_shareMem.MemLASet(no, i32);
                         break;
                     case 2:     //signed 4byte
                         int siv = 0;
@@ -531,7 +530,7 @@ namespace Https2Modbus
                         {
                             siv = (int)m_errVal;
                         }
-                        bRc = m_XL.MemLASet(no, siv);
+                        bRc = m_shareMem.MemLASet(no, siv);
                         break;
                     case 0:     //float 4byte floatはバイトオーダー変換をしない
                     default:
@@ -541,7 +540,7 @@ namespace Https2Modbus
                             iv = m_errVal;
                         }
 
-                        m_XL.MemLASet(no, iv);
+                        m_shareMem.MemLASet(no, iv);
                         break;
 
                 }
@@ -600,7 +599,7 @@ namespace Https2Modbus
 
                 if (m_shareMemoryOn == true)
                 {
-                    m_XL.MemLDSet(no, i16);
+                    m_shareMem.MemLDSet(no, i16);
                 }
                 m_memD[no] = i16;
 
@@ -623,7 +622,7 @@ namespace Https2Modbus
             {
                 if (m_shareMemoryOn == true)
                 {
-                    return m_XL.MemLAGetS(no, 0);
+                    return m_shareMem.MemLAGetS(no, 0);
                 }
                 else
                 {
@@ -641,14 +640,13 @@ namespace Https2Modbus
         /// </summary>
         /// <param name="no"></param>
         /// <returns>アナログ値</returns>
-        private uint getAnaInt32(int no)
+        private uint getAnaUInt32(int no)
         {
             try
             {
                 if (m_shareMemoryOn == true)
                 {
-                    uint temp = m_XL.MemLAGetU(no, 0);
-                    return temp;
+                    return m_shareMem.MemLAGetU(no, 0);
                 }
                 else
                 {
@@ -666,14 +664,13 @@ namespace Https2Modbus
         /// </summary>
         /// <param name="no"></param>
         /// <returns>アナログ値</returns>
-        private int getAnaUInt32(int no)
+        private int getAnaInt32(int no)
         {
             try
             {
                 if (m_shareMemoryOn == true)
                 {
-                    int temp = m_XL.MemLAGetI(no, 0);
-                    return temp;
+                    return m_shareMem.MemLAGetI(no, 0);
                 }
                 else
                 {
@@ -696,7 +693,7 @@ namespace Https2Modbus
             {
                 if (m_shareMemoryOn == true)
                 {
-                    return m_XL.MemLDGet(no, 0);
+                    return m_shareMem.MemLDGet(no, 0);
                 }
                 else
                 {
@@ -772,10 +769,10 @@ namespace Https2Modbus
                             Thread.Sleep(5000);
 
                             //設定の「設定更新時に記憶域と出力を初期化する」が有効な場合初期化する
-                            if (m_comSet.CleanOnUpdata == true)
+                            if (m_comSet.CleanOnUpdate == true)
                             {
-                                m_XL.MemLAClean();
-                                m_XL.MemLDClean();
+                                m_shareMem.MemLAClean();
+                                m_shareMem.MemLDClean();
                                 Array.Clear(m_memA, 0, LOCAL_MEM_SIZE);
                                 Array.Clear(m_memD, 0, LOCAL_MEM_SIZE);
                             }
@@ -867,7 +864,7 @@ namespace Https2Modbus
                 }
                 Thread.Sleep(1000);
             }
-            m_XL.MemDispose();
+            m_shareMem.MemDispose();
             bkgWorkerHttpsMain.Dispose();
             bkgWorkerModbusMain.Dispose();
             m_listA = null;
@@ -956,8 +953,7 @@ namespace Https2Modbus
                     if (m_httpsErrFlg != -1 && m_threadStop_HttpsFlg == false && m_threadStopFlg == false)
                     {
                         m_httpsErrFlg = -1;
-                        string output = "クラウド セッションID取得失敗";
-                        g_log.WriteTraceLog("[ERR] " + output);
+                        g_log.WriteTraceLog("[ERR] " + "クラウド セッションID取得失敗");
                     }
                     return "";
                 }
@@ -966,13 +962,11 @@ namespace Https2Modbus
                     if (m_httpsErrFlg != 1)
                     {
                         m_httpsErrFlg = 1;
-                        string output = "クラウド セッションID取得成功";
-                        g_log.WriteTraceLog("[INFO] " + output);
+                        g_log.WriteTraceLog("[INFO] " + "クラウド セッションID取得成功");
                     }
                     else if ((m_comSet.DebugLog & 1) == 1)
                     {
-                        string output = "クラウド セッションID取得済み";
-                        g_log.WriteTraceLog("[INFO] " + output);
+                        g_log.WriteTraceLog("[INFO] " + "クラウド セッションID取得済み");
                     }
                 }
 
@@ -984,7 +978,7 @@ namespace Https2Modbus
                     string key = m_listKeys[m_listKeys.Keys[i]][0];
                     keys += "," + key;
                     cnt++;
-                    if (cnt >= m_comSet.ReuestMax || i >= m_listKeys.Count - 1)
+                    if (cnt >= m_comSet.RequestMax || i >= m_listKeys.Count - 1)
                     {
                         cnt = 0;
 
@@ -1003,36 +997,34 @@ namespace Https2Modbus
                         string retVal = await Https.GetVal(jsessionid, keys, g_log);
                         if ((m_comSet.DebugLog & 1) == 1)
                         {
-                            string output = " key=" + keys + " get=" + retVal;
-                            g_log.WriteTraceLog("[INFO] " + output);
+                            g_log.WriteTraceLog("[INFO] " + " key=" + keys + " get=" + retVal);
                         }
                         s = keys;
                         cnt = 0;
                         keys = "";
-                        SortedList<int, string[]> m_listFT_H = new SortedList<int, string[]>();
-                        Cls_Sub.ReadCSVText(ref m_listFT_H, retVal, g_log);
-                        if (m_listFT_H.Count >= 2)
+                        SortedList<int, string[]> csvRows = new SortedList<int, string[]>();
+                        Cls_Sub.ReadCSVText(ref csvRows, retVal, g_log);
+                        if (csvRows.Count >= 2)
                         {
-                            if (m_listFT_H[0][0] != "TIME")
+                            if (csvRows[0][0] != "TIME")
                             {
                                 if (m_httpsErrFlg != -1)
                                 {
-                                    string output = "クラウド データ取得失敗 key=" + s + " s = "+ retVal;
-                                    g_log.WriteTraceLog("[ERR] " + output);
+                                    g_log.WriteTraceLog("[ERR] " + "クラウド データ取得失敗 key=" + s + " s = "+ retVal);
                                 }
                             }
                             else
                             {
-                                for (int ii = 1; ii < m_listFT_H[0].Length - 1; ii++)
+                                for (int ii = 1; ii < csvRows[0].Length - 1; ii++)
                                 {
                                     for (int j = 0; j < m_listA.Count; j++)
                                     {
                                         int keyA = m_listA.Keys[j];
-                                        if (m_listA[keyA].ckey[0] != m_listFT_H[0][ii])
+                                        if (m_listA[keyA].ckey[0] != csvRows[0][ii])
                                         {
                                             continue;
                                         }
-                                        string getVal = m_listFT_H[1][ii];
+                                        string getVal = csvRows[1][ii];
                                         if (!setAna(keyA, getVal, m_listA[keyA].type) && (m_comSet.DebugLog & 1) == 1)
                                         {
                                             g_log.WriteTraceLog("[WARNING] クラウドから取得した値が数値以外です。アナログNo" + keyA.ToString() + " val=[" + getVal + "]", null);
@@ -1042,13 +1034,13 @@ namespace Https2Modbus
                                     for (int j = 0; j < m_listD.Count; j++)
                                     {
                                         int keyD = m_listD.Keys[j];
-                                        if (m_listD[keyD].ckey[0] != m_listFT_H[0][ii])
+                                        if (m_listD[keyD].ckey[0] != csvRows[0][ii])
                                         {
                                             continue;
                                         }
 
-                                        string getVal = m_listFT_H[1][ii];
-                                        if (!setDig(keyD, m_listFT_H[1][ii]) && (m_comSet.DebugLog & 1) == 1)
+                                        string getVal = csvRows[1][ii];
+                                        if (!setDig(keyD, csvRows[1][ii]) && (m_comSet.DebugLog & 1) == 1)
                                         {
                                             g_log.WriteTraceLog("[WARNING] クラウドから取得した値が数値以外です。デジタルNo" + keyD.ToString() + " val=[" + getVal + "]", null);
                                             break;
@@ -1080,8 +1072,7 @@ namespace Https2Modbus
                     if (m_httpsErrFlg != -1 && m_threadStop_HttpsFlg == false && m_threadStopFlg == false)
                     {
                         m_httpsErrFlg = -1;
-                        string output = "クラウド セッションID取得失敗";
-                        g_log.WriteTraceLog("[ERR] " + output);
+                        g_log.WriteTraceLog("[ERR] " + "クラウド セッションID取得失敗");
                     }
                     return "";
                 }
@@ -1090,13 +1081,11 @@ namespace Https2Modbus
                     if (m_httpsErrFlg != 1)
                     {
                         m_httpsErrFlg = 1;
-                        string output = "クラウド セッションID取得成功";
-                        g_log.WriteTraceLog("[INFO] " + output);
+                        g_log.WriteTraceLog("[INFO] " + "クラウド セッションID取得成功");
                     }
                     else if ((m_comSet.DebugLog & 1) == 1)
                     {
-                        string output = "クラウド セッションID取得済み";
-                        g_log.WriteTraceLog("[INFO] " + output);
+                        g_log.WriteTraceLog("[INFO] " + "クラウド セッションID取得済み");
                     }
                 }
                 int cnt = 0;
@@ -1111,7 +1100,7 @@ namespace Https2Modbus
                     }
                     data_point_sids += m_listKeys[m_listKeys.Keys[i]][3] + ",";
                     cnt++;
-                    if (i >= m_listKeys.Count - 1 || dev_sid != m_listKeys[m_listKeys.Keys[i + 1]][2] || cnt >= m_comSet.ReuestMax)
+                    if (i >= m_listKeys.Count - 1 || dev_sid != m_listKeys[m_listKeys.Keys[i + 1]][2] || cnt >= m_comSet.RequestMax)
                     {
                         cnt = 0;
 
@@ -1362,20 +1351,20 @@ namespace Https2Modbus
 
                                                 if (sigInfo.IndexOfKey(id) >= 0)
                                                 {
-                                                    if (sigInfo[sigInfo.Keys[sigInfo.IndexOfKey(id)]][3].ToLower() == scalingConfig_DISABLE)
+                                                    if (sigInfo[id][3].ToLower() == scalingConfig_DISABLE)
                                                     {
                                                         try
                                                         {
-                                                            switch (sigInfo[sigInfo.Keys[sigInfo.IndexOfKey(id)]][5])
+                                                            switch (sigInfo[id][5])
                                                             {
                                                                 case "BIN":
-                                                                    if (sigInfo[sigInfo.Keys[sigInfo.IndexOfKey(id)]][4].IndexOf("符号あり") < 0)
+                                                                    if (sigInfo[id][4].IndexOf("符号あり") < 0)
                                                                     {
                                                                         getVal = Convert.ToUInt32(getVal, 2).ToString();
                                                                     }
                                                                     else
                                                                     {
-                                                                        if (sigInfo[sigInfo.Keys[sigInfo.IndexOfKey(id)]][4].IndexOf("ダブル") >= 0)
+                                                                        if (sigInfo[id][4].IndexOf("ダブル") >= 0)
                                                                         {
                                                                             getVal = Convert.ToInt32(getVal, 2).ToString();
                                                                         }
@@ -1386,13 +1375,13 @@ namespace Https2Modbus
                                                                     }
                                                                     break;
                                                                 case "HEX":
-                                                                    if (sigInfo[sigInfo.Keys[sigInfo.IndexOfKey(id)]][4].IndexOf("符号あり") < 0)
+                                                                    if (sigInfo[id][4].IndexOf("符号あり") < 0)
                                                                     {
                                                                         getVal = Convert.ToUInt32(getVal, 16).ToString();
                                                                     }
                                                                     else
                                                                     {
-                                                                        if (sigInfo[sigInfo.Keys[sigInfo.IndexOfKey(id)]][4].IndexOf("ダブル") >= 0)
+                                                                        if (sigInfo[id][4].IndexOf("ダブル") >= 0)
                                                                         {
                                                                             getVal = Convert.ToInt32(getVal, 16).ToString();
                                                                         }
@@ -1406,7 +1395,7 @@ namespace Https2Modbus
                                                         }
                                                         catch (Exception ex)
                                                         {
-                                                            g_log.WriteTraceLog("[ERR] 値変換エラー deviceName=[" + sigInfo[sigInfo.Keys[sigInfo.IndexOfKey(id)]][6] + "] displayValue=[" + getVal + "] dataType=[" + sigInfo[sigInfo.Keys[sigInfo.IndexOfKey(id)]][4] + "] dataFormat=[" + sigInfo[sigInfo.Keys[sigInfo.IndexOfKey(id)]][5] + "] ex =", ex);
+                                                            g_log.WriteTraceLog("[ERR] 値変換エラー deviceName=[" + sigInfo[id][6] + "] displayValue=[" + getVal + "] dataType=[" + sigInfo[id][4] + "] dataFormat=[" + sigInfo[id][5] + "] ex =", ex);
                                                             continue;
                                                         }
                                                     }
@@ -1470,16 +1459,14 @@ namespace Https2Modbus
             {
                 if (m_httpsErrFlg != -1)
                 {
-                    string output = "クラウド データ取得[全]失敗！！";
-                    g_log.WriteTraceLog("[ERR] " + output);                    
+                    g_log.WriteTraceLog("[ERR] " + "クラウド データ取得[全]失敗！！");                    
                 }
                 m_httpsErrFlg = -1;
                 return "";
             }
             if (m_httpsErrFlg == -1)
             {
-                string output = "クラウド データ取得[全]失敗[復帰]！！ (接続失敗数" + cloudConnectErrCnt.ToString() + "/" + gatewayIdMax.ToString() + ")";
-                g_log.WriteTraceLog("[INFO] " + output);
+                g_log.WriteTraceLog("[INFO] " + "クラウド データ取得[全]失敗[復帰]！！ (接続失敗数" + cloudConnectErrCnt.ToString() + "/" + gatewayIdMax.ToString() + ")");
             }
             m_httpsErrFlg = 1;
 
@@ -1694,7 +1681,7 @@ namespace Https2Modbus
                     byte iQueryFuncId = bRcvBuff[7];  //Function: 04=アナログインプットコマンド
                     Int16 iQueryStrtAddr = BitConverter.ToInt16(Cls_Sub.ByteOrder(bRcvBuff, 8, 2), 0);  //取得開始アドレス
                     Int16 iQueryCount = BitConverter.ToInt16(Cls_Sub.ByteOrder(bRcvBuff, 10, 2), 0);  //アドレス数
-                    iQueryStrtAddr++;   //なんか違ったので補正必要
+                    iQueryStrtAddr++;   //要求のアドレスは0始まり、信号Noは1始まり
 
                     if (m_threadStop_ModbusFlg == true || m_threadStopFlg == true)      //自アプリ終了
                     {
@@ -1731,7 +1718,7 @@ namespace Https2Modbus
                             for (int j2 = 0; j2 < 8; j2++)
                             {
                                 //記憶域から値取得
-                                if ((m_shareMemoryOn ? m_XL.MemLDGet(iQueryStrtAddr + j2 + i2 * 8, -1) : getDig(iQueryStrtAddr + j2 + i2 * 8)) != 0)
+                                if ((m_shareMemoryOn ? m_shareMem.MemLDGet(iQueryStrtAddr + j2 + i2 * 8, -1) : getDig(iQueryStrtAddr + j2 + i2 * 8)) != 0)
                                 {
                                     lbSetVal[j2] = true;
                                 }
@@ -1748,8 +1735,7 @@ namespace Https2Modbus
                     }
                     else if ((iQueryFuncId == 0x04 || iQueryFuncId == 0x03) && iQueryCount >= 1 && iQueryCount <= 125)  //
                     {
-                        int i3 = -4;
-                        i3 = -2;
+                        int i3 = -2;
                         for (int i2 = 0; i2 <= iQueryCount - 1; i2++)   //
                         {
                             i3 += 2;
@@ -1761,15 +1747,15 @@ namespace Https2Modbus
                                 byte[] bWriteU32Tmp = new byte[4];
                                 if (iType == 1)
                                 {
-                                    bWriteU32Tmp = BitConverter.GetBytes(m_shareMemoryOn ? m_XL.MemLAGetU(iQueryStrtAddr + i2, (uint)m_errVal) : getAnaInt32(iQueryStrtAddr + i2));
+                                    bWriteU32Tmp = BitConverter.GetBytes(m_shareMemoryOn ? m_shareMem.MemLAGetU(iQueryStrtAddr + i2, (uint)m_errVal) : getAnaUInt32(iQueryStrtAddr + i2));
                                 }
                                 else if (iType == 2)
                                 {
-                                    bWriteU32Tmp = BitConverter.GetBytes(m_shareMemoryOn ? m_XL.MemLAGetI(iQueryStrtAddr + i2, (int)m_errVal) : getAnaUInt32(iQueryStrtAddr + i2));
+                                    bWriteU32Tmp = BitConverter.GetBytes(m_shareMemoryOn ? m_shareMem.MemLAGetI(iQueryStrtAddr + i2, (int)m_errVal) : getAnaInt32(iQueryStrtAddr + i2));
                                 }
                                 else
                                 {
-                                    bWriteU32Tmp = BitConverter.GetBytes(m_shareMemoryOn ? m_XL.MemLAGetS(iQueryStrtAddr + i2, (int)m_errVal) : getAnaSingle(iQueryStrtAddr + i2));      //センサー値はfloat型で送る
+                                    bWriteU32Tmp = BitConverter.GetBytes(m_shareMemoryOn ? m_shareMem.MemLAGetS(iQueryStrtAddr + i2, (int)m_errVal) : getAnaSingle(iQueryStrtAddr + i2));      //センサー値はfloat型で送る
                                 }
 
                                 if (m_comSet.ModbusByteorder == 2)
@@ -2380,8 +2366,7 @@ namespace Https2Modbus
                 pInfo.Arguments = logFile;
 
 
-                System.Diagnostics.Process p;
-                p = System.Diagnostics.Process.Start(pInfo);
+                System.Diagnostics.Process.Start(pInfo);
 
             }
             catch
