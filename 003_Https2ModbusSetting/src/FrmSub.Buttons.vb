@@ -24,7 +24,7 @@ Partial Public Class FrmSub
         End Select
         ' The count comes from the value list and is shown against the fixed limit of 100, e.g.
         ' "(3/100)".
-        Lbl_CloudListMAX.Text = "(" & LBox_CloudList_Val.Items.Count & "/" & 100 & ")"
+        Lbl_CloudListMAX.Text = "(" & LBox_CloudList_Val.Items.Count & "/" & CLOUD_LIST & ")"
     End Sub
 
     'Cloud選択
@@ -44,10 +44,10 @@ Partial Public Class FrmSub
     End Sub
 
     'IP制限の有無
-    Private Sub ChkBox_Fillter_CheckedChanged(sender As Object, e As EventArgs) Handles ChkBox_Fillter.CheckedChanged
+    Private Sub ChkBox_Filter_CheckedChanged(sender As Object, e As EventArgs) Handles ChkBox_Filter.CheckedChanged
         ' Turning the filter off only disables the controls and greys the list. Entries already in
         ' the list are kept.
-        If ChkBox_Fillter.Checked Then
+        If ChkBox_Filter.Checked Then
             TBox_FilIP.Enabled = True
             LBox_FilIPList.Enabled = True
             LBox_FilIPList.BackColor = SystemColors.Window
@@ -69,8 +69,8 @@ Partial Public Class FrmSub
         If IpCheck(TBox_FilIP.Text) = False Then '//アドレスのエラーチェック
             MsgBox("IPアドレスの設定が不正です。", MsgBoxStyle.Exclamation, APP_NAME)
             Exit Sub
-        ElseIf LBox_FilIPList.Items.Count >= 100 Then
-            MsgBox("登録できる数は" & 100 & "個までです。", MsgBoxStyle.Exclamation, APP_NAME)
+        ElseIf LBox_FilIPList.Items.Count >= MODBUS_FILTER Then
+            MsgBox("登録できる数は" & MODBUS_FILTER & "個までです。", MsgBoxStyle.Exclamation, APP_NAME)
             Exit Sub
         End If
         Dim str As String = ipFormat(TBox_FilIP.Text)
@@ -82,14 +82,14 @@ Partial Public Class FrmSub
         Next
         LBox_FilIPList.Items.Add(str)  '//追加
         ' Keeps the counter in step after a successful add, e.g. "(4/100)".
-        Lbl_FMax.Text = "(" & LBox_FilIPList.Items.Count & "/" & 100 & ")"
+        Lbl_FMax.Text = "(" & LBox_FilIPList.Items.Count & "/" & MODBUS_FILTER & ")"
     End Sub
 
     '削除
     Private Sub Btn_Delete_Click(sender As Object, e As EventArgs) Handles Btn_Delete.Click
         If LBox_FilIPList.SelectedIndex < 0 Then Exit Sub   '//未選択なら帰る
         LBox_FilIPList.Items.RemoveAt(LBox_FilIPList.SelectedIndex) '//選択を削除
-        Lbl_FMax.Text = "(" & LBox_FilIPList.Items.Count & "/" & 100 & ")"
+        Lbl_FMax.Text = "(" & LBox_FilIPList.Items.Count & "/" & MODBUS_FILTER & ")"
     End Sub
 
 #Region "common"
@@ -158,13 +158,13 @@ Partial Public Class FrmSub
     End Sub
 
     '4.更新ファイル選択ボタン--------------------------------------
-    Private Sub Btn_UpdataFile_Click(sender As Object, e As EventArgs) Handles Btn_UpdataFile.Click
-        Dim sFile As String = TBox_UpdataFile.Text
+    Private Sub Btn_UpdateFile_Click(sender As Object, e As EventArgs) Handles Btn_UpdateFile.Click
+        Dim sFile As String = TBox_UpdateFile.Text
         Dim sTitle As String = "通知するCloud Socket Q 設定ファイルを選択してください"
         Dim sFilter As String = "iniファイル(*.ini)|*.ini|すべてのファイル(*.*)|*.*"
         If FileSelectDlg(sFile, sTitle, sFilter) Then
             ' Only the path is stored; nothing is reloaded for this file.
-            TBox_UpdataFile.Text = sFile
+            TBox_UpdateFile.Text = sFile
         End If
     End Sub
 #End Region

@@ -100,7 +100,7 @@ Partial Class FrmSub
         Me.Btn_Delete = New System.Windows.Forms.Button()
         Me.Btn_Add = New System.Windows.Forms.Button()
         Me.LBox_FilIPList = New System.Windows.Forms.ListBox()
-        Me.ChkBox_Fillter = New System.Windows.Forms.CheckBox()
+        Me.ChkBox_Filter = New System.Windows.Forms.CheckBox()
         Me.TBox_FilIP = New System.Windows.Forms.TextBox()
         Me.TBox_M_Port = New System.Windows.Forms.TextBox()
         Me.Label28 = New System.Windows.Forms.Label()
@@ -121,8 +121,8 @@ Partial Class FrmSub
         Me.Label27 = New System.Windows.Forms.Label()
         Me.Label25 = New System.Windows.Forms.Label()
         Me.GroupBox5 = New System.Windows.Forms.GroupBox()
-        Me.TBox_UpdataFile = New System.Windows.Forms.TextBox()
-        Me.Btn_UpdataFile = New System.Windows.Forms.Button()
+        Me.TBox_UpdateFile = New System.Windows.Forms.TextBox()
+        Me.Btn_UpdateFile = New System.Windows.Forms.Button()
         Me.Label22 = New System.Windows.Forms.Label()
         Me.GroupBox4 = New System.Windows.Forms.GroupBox()
         Me.TBox_FileCloudList = New System.Windows.Forms.TextBox()
@@ -1092,7 +1092,7 @@ Partial Class FrmSub
         Me.GroupBox3.Controls.Add(Me.Btn_Delete)
         Me.GroupBox3.Controls.Add(Me.Btn_Add)
         Me.GroupBox3.Controls.Add(Me.LBox_FilIPList)
-        Me.GroupBox3.Controls.Add(Me.ChkBox_Fillter)
+        Me.GroupBox3.Controls.Add(Me.ChkBox_Filter)
         Me.GroupBox3.Controls.Add(Me.TBox_FilIP)
         Me.GroupBox3.Controls.Add(Me.TBox_M_Port)
         Me.GroupBox3.Controls.Add(Me.Label28)
@@ -1198,15 +1198,15 @@ Partial Class FrmSub
         Me.LBox_FilIPList.Sorted = True
         Me.LBox_FilIPList.TabIndex = 7
         '
-        'ChkBox_Fillter
+        'ChkBox_Filter
         '
-        Me.ChkBox_Fillter.AutoSize = True
-        Me.ChkBox_Fillter.Location = New System.Drawing.Point(20, 149)
-        Me.ChkBox_Fillter.Name = "ChkBox_Fillter"
-        Me.ChkBox_Fillter.Size = New System.Drawing.Size(141, 25)
-        Me.ChkBox_Fillter.TabIndex = 3
-        Me.ChkBox_Fillter.Text = "接続フィルタ有効"
-        Me.ChkBox_Fillter.UseVisualStyleBackColor = True
+        Me.ChkBox_Filter.AutoSize = True
+        Me.ChkBox_Filter.Location = New System.Drawing.Point(20, 149)
+        Me.ChkBox_Filter.Name = "ChkBox_Filter"
+        Me.ChkBox_Filter.Size = New System.Drawing.Size(141, 25)
+        Me.ChkBox_Filter.TabIndex = 3
+        Me.ChkBox_Filter.Text = "接続フィルタ有効"
+        Me.ChkBox_Filter.UseVisualStyleBackColor = True
         '
         'TBox_FilIP
         '
@@ -1417,8 +1417,8 @@ Partial Class FrmSub
         'GroupBox5
         '
         Me.GroupBox5.BackColor = System.Drawing.Color.Transparent
-        Me.GroupBox5.Controls.Add(Me.TBox_UpdataFile)
-        Me.GroupBox5.Controls.Add(Me.Btn_UpdataFile)
+        Me.GroupBox5.Controls.Add(Me.TBox_UpdateFile)
+        Me.GroupBox5.Controls.Add(Me.Btn_UpdateFile)
         Me.GroupBox5.Controls.Add(Me.Label22)
         Me.GroupBox5.Location = New System.Drawing.Point(24, 447)
         Me.GroupBox5.Margin = New System.Windows.Forms.Padding(2)
@@ -1429,24 +1429,24 @@ Partial Class FrmSub
         Me.GroupBox5.TabStop = False
         Me.GroupBox5.Text = "その他ファイル"
         '
-        'TBox_UpdataFile
+        'TBox_UpdateFile
         '
-        Me.TBox_UpdataFile.Location = New System.Drawing.Point(206, 25)
-        Me.TBox_UpdataFile.Margin = New System.Windows.Forms.Padding(2)
-        Me.TBox_UpdataFile.Name = "TBox_UpdataFile"
-        Me.TBox_UpdataFile.ReadOnly = True
-        Me.TBox_UpdataFile.Size = New System.Drawing.Size(445, 28)
-        Me.TBox_UpdataFile.TabIndex = 72
+        Me.TBox_UpdateFile.Location = New System.Drawing.Point(206, 25)
+        Me.TBox_UpdateFile.Margin = New System.Windows.Forms.Padding(2)
+        Me.TBox_UpdateFile.Name = "TBox_UpdateFile"
+        Me.TBox_UpdateFile.ReadOnly = True
+        Me.TBox_UpdateFile.Size = New System.Drawing.Size(445, 28)
+        Me.TBox_UpdateFile.TabIndex = 72
         '
-        'Btn_UpdataFile
+        'Btn_UpdateFile
         '
-        Me.Btn_UpdataFile.Location = New System.Drawing.Point(655, 29)
-        Me.Btn_UpdataFile.Margin = New System.Windows.Forms.Padding(2)
-        Me.Btn_UpdataFile.Name = "Btn_UpdataFile"
-        Me.Btn_UpdataFile.Size = New System.Drawing.Size(22, 18)
-        Me.Btn_UpdataFile.TabIndex = 73
-        Me.Btn_UpdataFile.Text = "…"
-        Me.Btn_UpdataFile.UseVisualStyleBackColor = True
+        Me.Btn_UpdateFile.Location = New System.Drawing.Point(655, 29)
+        Me.Btn_UpdateFile.Margin = New System.Windows.Forms.Padding(2)
+        Me.Btn_UpdateFile.Name = "Btn_UpdateFile"
+        Me.Btn_UpdateFile.Size = New System.Drawing.Size(22, 18)
+        Me.Btn_UpdateFile.TabIndex = 73
+        Me.Btn_UpdateFile.Text = "…"
+        Me.Btn_UpdateFile.UseVisualStyleBackColor = True
         '
         'Label22
         '

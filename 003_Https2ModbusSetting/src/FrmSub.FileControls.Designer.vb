@@ -9,8 +9,8 @@ Partial Class FrmSub
     Friend WithEvents Label24 As Label
     Friend WithEvents Label25 As Label
     Friend WithEvents GroupBox5 As GroupBox
-    Friend WithEvents TBox_UpdataFile As TextBox
-    Friend WithEvents Btn_UpdataFile As Button
+    Friend WithEvents TBox_UpdateFile As TextBox
+    Friend WithEvents Btn_UpdateFile As Button
     Friend WithEvents Label22 As Label
     Friend WithEvents GroupBox4 As GroupBox
     Friend WithEvents TBox_FileCloudList As TextBox
@@ -51,7 +51,7 @@ Partial Class FrmSub
     Friend WithEvents Btn_Ddel As Button
     Friend WithEvents Btn_Dadd As Button
     Friend WithEvents Pct_PwRst As System.Windows.Forms.PictureBox
-    Friend WithEvents ChkBox_Fillter As CheckBox
+    Friend WithEvents ChkBox_Filter As CheckBox
     Friend WithEvents TBox_FilIP As TextBox
     Friend WithEvents Btn_Delete As Button
     Friend WithEvents Btn_Add As Button

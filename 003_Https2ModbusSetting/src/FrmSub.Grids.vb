@@ -309,12 +309,12 @@ Partial Public Class FrmSub
             For i = 0 To .ColumnCount - 1
                 Select Case CBox_CloudType.Text
                     ' Headers follow the cloud type selected when the style is set. After changing
-                    ' CBox_CloudType, the cloud list must be reloaded to relabel it. g_ReqestMax
+                    ' CBox_CloudType, the cloud list must be reloaded to relabel it. g_RequestMax
                     ' is 20 for every type.
-                    Case ARR_CLOUD_TYPE(0) : .Columns(i).HeaderText = ARR_HEDNAME_C_EF(i) : g_ReqestMax = 20
-                    Case ARR_CLOUD_TYPE(1) : .Columns(i).HeaderText = ARR_HEDNAME_C_YE(i) : g_ReqestMax = 20
-                    Case ARR_CLOUD_TYPE(2) : .Columns(i).HeaderText = ARR_HEDNAME_C_AS(i) : g_ReqestMax = 20
-                    Case Else : .Columns(i).HeaderText = ARR_HEDNAME_C(i) : g_ReqestMax = 20
+                    Case ARR_CLOUD_TYPE(0) : .Columns(i).HeaderText = ARR_HEDNAME_C_EF(i) : g_RequestMax = 20
+                    Case ARR_CLOUD_TYPE(1) : .Columns(i).HeaderText = ARR_HEDNAME_C_YE(i) : g_RequestMax = 20
+                    Case ARR_CLOUD_TYPE(2) : .Columns(i).HeaderText = ARR_HEDNAME_C_AS(i) : g_RequestMax = 20
+                    Case Else : .Columns(i).HeaderText = ARR_HEDNAME_C(i) : g_RequestMax = 20
                 End Select
             Next
 
@@ -418,7 +418,7 @@ Partial Public Class FrmSub
                             ' were cleared above and the style step turned off the user new-row
                             ' line.
                             .Rows(IdxR).Cells(0).Value = DNum
-                            .Rows(IdxR).Cells(1).Value = CType(Str, String)
+                            .Rows(IdxR).Cells(1).Value = Str
                             Select Case IdxS
                                 Case 1 : .Rows(IdxR).Cells(2).Value = ARR_TYPENAME(1)
                                 Case 2 : .Rows(IdxR).Cells(2).Value = ARR_TYPENAME(2)
@@ -434,7 +434,7 @@ Partial Public Class FrmSub
                             End If
                             ' Column 4 holds the cloud ID. CollationListA/D compare it with column
                             ' 0 of the cloud grid.
-                            .Rows(IdxR).Cells(4).Value = CType(Str2, String)
+                            .Rows(IdxR).Cells(4).Value = Str2
                             IdxR += 1
                         End If
                     End If
@@ -525,7 +525,7 @@ Partial Public Class FrmSub
 
                         '正常処理上限数以上の場合=除外処理カウント
                         'データ処理 上限からオーバーする場合=除外処理カウント
-                        If .Rows.Count >= 1000 Then
+                        If .Rows.Count >= LIMIT_CLOUD_SIG Then
                             DupliFlg = True '上限数超過の警告用フラグ
                             If DupliLst.IndexOf(str) < 0 Then
                                 DupliLst.Add(str)

@@ -313,8 +313,8 @@ Partial Public Class FrmSub
             Dim sLogFile = GetIniString(sGroupName, "File", m_FilePath, "")
             ' A non-numeric MaxCount or MaxSize makes CInt throw, so the function returns False
             ' and the log is never opened.
-            Dim iMaxCount As Integer = CInt(GetIniString(sGroupName, "MaxCount", m_FilePath, CStr(0)))
-            Dim iMaxSize As Integer = CInt(GetIniString(sGroupName, "MaxSize", m_FilePath, CStr(0)))
+            Dim iMaxCount As Integer = CInt(GetIniString(sGroupName, "MaxCount", m_FilePath, "0"))
+            Dim iMaxSize As Integer = CInt(GetIniString(sGroupName, "MaxSize", m_FilePath, "0"))
             g_LogNo = RWA_LogFile.RWA_LFOpen(sLogFile, iMaxCount, iMaxSize, 2, 3, -1, -1)
             ' The log must be opened first so g_LogNo is valid for this line.
             Call RWA_LogFile.RWA_LFPrint(g_LogNo, 1, -1, -1, "#INFO# START!!")

@@ -186,7 +186,7 @@ Partial Public Class FrmSub
     ''' <summary>
     ''' Modbus信号リストをcsvを保存する
     ''' </summary>
-    Private Sub Btn_SaveModobus_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Btn_SaveModbus_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         If MsgBox("Modbus信号リストを保存しますか？", MsgBoxStyle.YesNo, APP_NAME) <> MsgBoxResult.No Then
             ' The paths come from the text boxes at save time. Later log lines and reloads use
             ' these values.
@@ -311,7 +311,7 @@ Partial Public Class FrmSub
                     Threading.Thread.Sleep(10)
                 Next
                 'フラグファイル更新
-                StrRefFile = TBox_UpdataFile.Text
+                StrRefFile = TBox_UpdateFile.Text
                 ' Writing the Date key is the change notice. It comes only after WriteSetting and
                 ' all three CSV saves, so the notice follows the written files.
                 PutIniString("Select", "Date", Now().ToString("yyyy/MM/dd HH:mm:ss"), StrRefFile)

@@ -45,7 +45,7 @@ Partial Public Class FrmSub
 
                 '起動設定ファイル(Https2Modbus.ini)
                 sTemp = GetIniString(sSec, "RunSettingFile", sFile, "")
-                TBox_UpdataFile.Text = IIf((sTemp <> ""), sTemp, sFolder & "\Https2Modbus.ini")
+                TBox_UpdateFile.Text = IIf((sTemp <> ""), sTemp, sFolder & "\Https2Modbus.ini")
 
                 Return False
             End If
@@ -249,7 +249,7 @@ Partial Public Class FrmSub
                     Next
 
                     '画面最大数表示
-                    Lbl_CloudListMAX.Text = "(" & LBox_CloudList_Val.Items.Count & "/" & 100 & ")"
+                    Lbl_CloudListMAX.Text = "(" & LBox_CloudList_Val.Items.Count & "/" & CLOUD_LIST & ")"
 
             End Select
 
@@ -274,9 +274,9 @@ Partial Public Class FrmSub
 
             '接続先フィルター
             If GetIniString(sSec, "FilterOn", sFile, "") = "1" Then
-                ChkBox_Fillter.Checked = True
+                ChkBox_Filter.Checked = True
             Else
-                ChkBox_Fillter.Checked = False
+                ChkBox_Filter.Checked = False
             End If
 
             ' Splitting an empty value still gives one empty element. Empty entries, including
@@ -292,7 +292,7 @@ Partial Public Class FrmSub
             Next
 
             '画面最大数表示
-            Lbl_FMax.Text = "(" & LBox_FilIPList.Items.Count & "/" & 100 & ")"
+            Lbl_FMax.Text = "(" & LBox_FilIPList.Items.Count & "/" & MODBUS_FILTER & ")"
 
 
             '-------------------------------------------------------
@@ -315,7 +315,7 @@ Partial Public Class FrmSub
 
             '起動設定ファイル(Https2Modbus.ini)
             sCrypt = GetIniString(sSec, "RunSettingFile", sFile, "")
-            TBox_UpdataFile.Text = IIf((sCrypt <> ""), sCrypt, sFolder & "\Https2Modbus.ini")
+            TBox_UpdateFile.Text = IIf((sCrypt <> ""), sCrypt, sFolder & "\Https2Modbus.ini")
 
 
             ' The caret is moved to the end of each path so that the file name end is what shows
@@ -333,9 +333,9 @@ Partial Public Class FrmSub
             TBox_FileCloudList.Focus()
             TBox_FileCloudList.ScrollToCaret()
 
-            TBox_UpdataFile.SelectionStart = TBox_UpdataFile.Text.Length
-            TBox_UpdataFile.Focus()
-            TBox_UpdataFile.ScrollToCaret()
+            TBox_UpdateFile.SelectionStart = TBox_UpdateFile.Text.Length
+            TBox_UpdateFile.Focus()
+            TBox_UpdateFile.ScrollToCaret()
 
             Btn_AllLoad.Focus()
 

@@ -51,9 +51,9 @@ Partial Public Class FrmSub
 
             'アップデート時削除選択
             If ChkBox_CleanOnUpdate.Checked = True Then
-                Call PutIniString(lsection, "CleanOnUpdate", CStr(1), dataPath)
+                Call PutIniString(lsection, "CleanOnUpdate", "1", dataPath)
             Else
-                Call PutIniString(lsection, "CleanOnUpdate", CStr(0), dataPath)
+                Call PutIniString(lsection, "CleanOnUpdate", "0", dataPath)
             End If
 
             '[File]
@@ -70,8 +70,8 @@ Partial Public Class FrmSub
             If TBox_FileCloudList.Text <> (iniPath & "\ListCloud.csv") Then
                 Call PutIniString(lsection, "SignalList_Cloud", TBox_FileCloudList.Text, dataPath)
             End If
-            If TBox_UpdataFile.Text <> (iniPath & "\Https2Modbus.ini") Then
-                Call PutIniString(lsection, "RunSettingFile", TBox_UpdataFile.Text, dataPath)
+            If TBox_UpdateFile.Text <> (iniPath & "\Https2Modbus.ini") Then
+                Call PutIniString(lsection, "RunSettingFile", TBox_UpdateFile.Text, dataPath)
             End If
 
             '[Cloud]
@@ -99,7 +99,7 @@ Partial Public Class FrmSub
             Call PutIniString(lsection, "ProxyUser", Cls_AES.Encrypt(TBox_ProxyUser.Text, CStr(ENCKEY_NET)), dataPath)
             Call PutIniString(lsection, "ProxyPassword", Cls_AES.Encrypt(TBox_ProxyPass.Text, CStr(ENCKEY_NET)), dataPath)
 
-            Call PutIniString(lsection, "RequestMax", CStr(g_ReqestMax), dataPath)
+            Call PutIniString(lsection, "RequestMax", CStr(g_RequestMax), dataPath)
 
             Select Case CBox_CloudType.Text
                 Case ARR_CLOUD_TYPE(0)
@@ -137,7 +137,7 @@ Partial Public Class FrmSub
                 CBox_M_32bit.Text = ARR_MODBUS_BYTEORDER(0)
             End If
 
-            If ChkBox_Fillter.Checked = True Then
+            If ChkBox_Filter.Checked = True Then
                 Call PutIniString(lsection, "FilterOn", "1", dataPath)
             Else
                 Call PutIniString(lsection, "FilterOn", "0", dataPath)
@@ -416,16 +416,16 @@ Partial Public Class FrmSub
                     Select Case CBox_CloudType.Text
                         Case ARR_CLOUD_TYPE(0)
                             .Columns(i).HeaderText = ARR_HEDNAME_C_EF(i)
-                            g_ReqestMax = 20
+                            g_RequestMax = 20
                         Case ARR_CLOUD_TYPE(1)
                             .Columns(i).HeaderText = ARR_HEDNAME_C_YE(i)
-                            g_ReqestMax = 20
+                            g_RequestMax = 20
                         Case ARR_CLOUD_TYPE(2)
                             .Columns(i).HeaderText = ARR_HEDNAME_C_EF(i)
-                            g_ReqestMax = 20
+                            g_RequestMax = 20
                         Case Else
                             .Columns(i).HeaderText = ARR_HEDNAME_C(i)
-                            g_ReqestMax = 20
+                            g_RequestMax = 20
                     End Select
                 Next
                 If .ColumnCount >= 6 Then
@@ -493,7 +493,7 @@ Partial Public Class FrmSub
                 LBox_CloudList_View.ClearSelected()
         End Select
         ' Shows the current count against 100, e.g. "(3/100)".
-        Lbl_CloudListMAX.Text = "(" & CStr(LBox_CloudList_Val.Items.Count) & "/" & CStr(100) & ")"
+        Lbl_CloudListMAX.Text = "(" & CStr(LBox_CloudList_Val.Items.Count) & "/" & CLOUD_LIST & ")"
     End Sub
 
     Private Sub Btn_CloudMod_Click(sender As Object, e As EventArgs) Handles Btn_CloudMod.Click
@@ -529,7 +529,7 @@ Partial Public Class FrmSub
 
                 LBox_CloudList_View.ClearSelected()
         End Select
-        Lbl_CloudListMAX.Text = "(" & CStr(LBox_CloudList_Val.Items.Count) & "/" & CStr(100) & ")"
+        Lbl_CloudListMAX.Text = "(" & CStr(LBox_CloudList_Val.Items.Count) & "/" & CLOUD_LIST & ")"
     End Sub
 
 #End Region

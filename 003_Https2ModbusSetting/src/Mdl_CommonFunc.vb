@@ -142,7 +142,7 @@ Public Module Mdl_CommonFunc
             ' gives "0".
             Return UBound(reg.Replace(value, AddressOf ReplaceAdd).Split(CChar(compare)))
         Catch ex As Exception
-            Return CStr(0)
+            Return "0"
         End Try
     End Function
 
@@ -179,9 +179,9 @@ Public Module Mdl_CommonFunc
         If MaxCount > 0 Then
             For i As Integer = 0 To files.Length - 1
                 Dim fd As New FileDate
-                fd.FileName = files(i).ToString
-                fd.CreDate = File.GetCreationTime(files(i).ToString)
-                fd.UpDate = File.GetLastWriteTime(files(i).ToString)
+                fd.FileName = files(i)
+                fd.CreDate = File.GetCreationTime(files(i))
+                fd.UpDate = File.GetLastWriteTime(files(i))
                 ' Keys continue from the current count, so entries are appended after anything
                 ' already in FileList.
                 FileList.Add(FileList.Count, fd)
@@ -193,9 +193,9 @@ Public Module Mdl_CommonFunc
         Else
             For i As Integer = 0 To files.Length - 1
                 Dim fd As New FileDate
-                fd.FileName = files(i).ToString
-                fd.CreDate = File.GetCreationTime(files(i).ToString)
-                fd.UpDate = File.GetLastWriteTime(files(i).ToString)
+                fd.FileName = files(i)
+                fd.CreDate = File.GetCreationTime(files(i))
+                fd.UpDate = File.GetLastWriteTime(files(i))
                 FileList.Add(FileList.Count, fd)
             Next
         End If
@@ -253,7 +253,6 @@ Public Module Mdl_CommonFunc
         Password = ""
 
         GetIniFolder = My.Application.Info.DirectoryPath.ToString
-        IniFileName = System.IO.Path.GetFileNameWithoutExtension(System.Environment.GetCommandLineArgs()(0))
         Dim strAppName As String = Assembly.GetExecutingAssembly().Location
         If strAppName.IndexOf("vshost") > 0 Then
             IniFileName = System.IO.Path.GetFileNameWithoutExtension(strAppName.Replace(".vshost", "")) & ".ini"
@@ -276,9 +275,8 @@ Public Module Mdl_CommonFunc
             MsgBox("パスワード情報が壊れています。パスワードリセットを実施ください。" & vbNewLine & ex.Message)
         End Try
 
-        ' "$$non" is the stored form of an empty password written by WritePassWord; it must match
-        ' PW_NON.
-        If retIni = "$$non" Then retIni = ""
+        ' PW_NON is the stored form of an empty password written by WritePassWord.
+        If retIni = PW_NON Then retIni = ""
         Password = retIni
 
         Return True
@@ -291,7 +289,6 @@ Public Module Mdl_CommonFunc
         Dim retIni As String
 
         GetIniFolder = My.Application.Info.DirectoryPath.ToString
-        IniFileName = System.IO.Path.GetFileNameWithoutExtension(System.Environment.GetCommandLineArgs()(0))
         Dim strAppName As String = Assembly.GetExecutingAssembly().Location
         If strAppName.IndexOf("vshost") > 0 Then
             IniFileName = System.IO.Path.GetFileNameWithoutExtension(strAppName.Replace(".vshost", "")) & ".ini"
@@ -305,10 +302,9 @@ Public Module Mdl_CommonFunc
             Return False
         End If
 
-        ' An empty password is stored as the marker "$$non", which ReadPassWord turns back into
-        ' "".
+        ' An empty password is stored as the marker PW_NON, which ReadPassWord turns back into "".
         If PW = "" Then
-            retIni = "$$non"
+            retIni = PW_NON
         Else
             retIni = PW
         End If

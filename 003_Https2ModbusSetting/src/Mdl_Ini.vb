@@ -42,7 +42,7 @@ Public Module Mdl_Ini
         ' Values longer than 1023 characters are cut to fit this 1024-character buffer.
         Dim strRet As New StringBuilder(1024)
         ' ini file read
-        Dim APIRET As Integer = Win32API.GetPrivateProfileString(lpSection, lpKeyName, defval, strRet, 1024, lpFileName)
+        Win32API.GetPrivateProfileString(lpSection, lpKeyName, defval, strRet, 1024, lpFileName)
         ' A missing file, section or key yields defval.
         Return strRet.ToString()
 

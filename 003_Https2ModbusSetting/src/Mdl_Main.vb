@@ -53,12 +53,12 @@ Module Mdl_Main
 
     ''' <summary>
     ''' PW_INI marks a password never set, which makes Main show the initial-setting dialog; PW_NON
-    ''' must match the "$$non" literal in ReadPassWord and WritePassWord.
+    ''' is the stored form of an empty password (ReadPassWord, WritePassWord).
     ''' </summary>
     Public Const PW_INI As String = "$$null"
     Public Const PW_NON As String = "$$non"
 
-    Public g_ReqestMax As Integer
+    Public g_RequestMax As Integer
     Public Const LIMIT_MODBUS_A_SIG As Integer = 5000
     Public Const LIMIT_MODBUS_D_SIG As Integer = 10000
     Public Const LIMIT_CLOUD_SIG As Integer = 1000
@@ -66,7 +66,7 @@ Module Mdl_Main
     Public Const LIMIT_DEF_MODBUS_CONNECT As Integer = 1
     Public Const LIMIT_DEF_TRYDAY As Integer = 14
 
-    Public Const MODBUS_FILLTER As Integer = 100
+    Public Const MODBUS_FILTER As Integer = 100
     Public Const CLOUD_LIST As Integer = 100
 
     Public Const INIDATE As String = "2000/01/01 00:00:00"
@@ -97,7 +97,7 @@ Module Mdl_Main
     Public g_Lic_TrialDay As Integer = 14
 
 
-    Public Class CloudSinglanInfo
+    Public Class CloudSignalInfo
         Public cid As String
         Public name As String
         Public remark As String

@@ -73,7 +73,7 @@ Public Class SettingToolTests
         Assert.Equal(("Line 1", "first" & vbCrLf & "second", True), (frm.TBox_Title.Text, frm.TBox_Comment.Text, frm.ChkBox_CleanOnUpdate.Checked))
         Assert.Equal(("MMCloud/Y's-Cloud", "60", "5"), (frm.CBox_CloudType.Text, frm.TBox_Sec.Text, frm.TBox_Offset.Text))
         Assert.Equal({"eFinder", "MMCloud/Y's-Cloud", "PUSHLOG"}, frm.CBox_CloudType.Items.Cast(Of String)())
-        Assert.Equal(("1502", ARR_MODBUS_BYTEORDER(1), True), (frm.TBox_M_Port.Text, frm.CBox_M_32bit.Text, frm.ChkBox_Fillter.Checked))
+        Assert.Equal(("1502", ARR_MODBUS_BYTEORDER(1), True), (frm.TBox_M_Port.Text, frm.CBox_M_32bit.Text, frm.ChkBox_Filter.Checked))
         Assert.Equal(("ライセンス未登録", "1台"), (frm.Lbl_Limit.Text, frm.Lbl_Modbus_Connect.Text))
         Assert.Equal(("(2件)", "(1件)", "(2件)"), (frm.Lbl_AMax.Text, frm.Lbl_DMax.Text, frm.Lbl_CCount.Text))
         Assert.Equal({"温度", "Dev1"}, {frm.DGViewMA.Rows(0).Cells(5).Value, frm.DGViewMA.Rows(0).Cells(6).Value})
@@ -210,8 +210,8 @@ Public Class SettingToolTests
         File.WriteAllText(other.F("OnlyOne.csv"), "#No" & vbCrLf & "9,X,0,1,,," & vbCrLf, SJIS)
         Dialogs.Run(Sub() CallPrivate(frm, "Btn_FileLocalListA_Click", Nothing, EventArgs.Empty), other:=Sub(f) ChooseFile(f, other.F("OnlyOne.csv")))
         Assert.Equal(("(1件)", 9), (frm.Lbl_AMax.Text, CInt(frm.DGViewMA.Rows(0).Cells(0).Value)))
-        Dialogs.Run(Sub() CallPrivate(frm, "Btn_UpdataFile_Click", Nothing, EventArgs.Empty), other:=Sub(f) ChooseFile(f, other.F("OnlyOne.csv")))
-        Assert.Equal(other.F("OnlyOne.csv"), frm.TBox_UpdataFile.Text)
+        Dialogs.Run(Sub() CallPrivate(frm, "Btn_UpdateFile_Click", Nothing, EventArgs.Empty), other:=Sub(f) ChooseFile(f, other.F("OnlyOne.csv")))
+        Assert.Equal(other.F("OnlyOne.csv"), frm.TBox_UpdateFile.Text)
     End Sub
 
     <Fact>
