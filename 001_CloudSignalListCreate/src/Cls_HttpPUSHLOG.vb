@@ -40,8 +40,7 @@ Public Class Cls_HttpPUSHLOG
                 '비동기 메세지 요청 
                 Dim response = Await Client.SendAsync(message)
                 If response.StatusCode <> Net.HttpStatusCode.OK Then Return "[ERR] " & response.StatusCode.ToString()
-                Dim strResult = response.Content.ReadAsStringAsync().Result
-                Return strResult
+                Return response.Content.ReadAsStringAsync().Result
             Catch ex As Exception
                 Return "[ERR] " & ex.Message
             End Try

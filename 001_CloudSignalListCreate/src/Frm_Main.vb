@@ -282,7 +282,7 @@ Public Class Frm_Main
     End Sub
 
 
-    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Btn_Snsyo.Click
+    Private Sub Btn_Snsyo_Click(sender As Object, e As EventArgs) Handles Btn_Snsyo.Click
 
         Dim sfd As OpenFileDialog = New OpenFileDialog
 
@@ -312,15 +312,6 @@ Public Class Frm_Main
         '自分のパス取得
         Dim path As String = My.Application.Info.DirectoryPath.ToString()
 
-        ' アプリケーションのファイル名を取得
-        Dim appName As String =
-            System.IO.Path.GetFileNameWithoutExtension(
-                System.Environment.GetCommandLineArgs()(0))
-
-        ' アプリケーションの実行ファイル名を含むフルパス
-        Dim appPath As String =
-            System.Reflection.Assembly.GetExecutingAssembly().Location
-
         '自分配下の Https2Modbus.csv 読込
         Dim TsushinIni As String = path & "\" & "Https2Modbus.csv"
 
@@ -334,7 +325,7 @@ Public Class Frm_Main
         'Cloudセクション
         Dim sectCloud As String = ""
 
-        sectCloud = CStr("Cloud")
+        sectCloud = "Cloud"
 
         Dim cldType As String
         cldType = GetIniString(sectCloud, "Type", TsushinIni, "NG")
@@ -496,8 +487,7 @@ Public Class Frm_Main
             Dim strJson As String = Await cld.GetDev(i)
 
             Try
-                Dim json As String = strJson
-                Dim rd As Object = JsonConvert.DeserializeObject(json)
+                Dim rd As Object = JsonConvert.DeserializeObject(strJson)
                 Dim Jstatus As String = ""
 
                 ' If there is no status field, Jstatus stays "". That is treated as not success,
@@ -552,8 +542,7 @@ Public Class Frm_Main
 
             Try
                 Dim Jstatus As String = ""
-                Dim json As String = strJson
-                Dim rd As Object = JsonConvert.DeserializeObject(json)
+                Dim rd As Object = JsonConvert.DeserializeObject(strJson)
                 If Not rd("status") Is Nothing Then
                     Jstatus = rd("status").ToString
                 End If
@@ -689,8 +678,7 @@ Public Class Frm_Main
                 errGatewayId += gatewayID + ","
 
             Else
-                Dim json As String = strJson
-                Dim rdCT As Object = JsonConvert.DeserializeObject(json)
+                Dim rdCT As Object = JsonConvert.DeserializeObject(strJson)
                 '戻り値にtriggers項目がない場合は単に情報なしと判断
                 If rdCT("triggers") Is Nothing Then
 
@@ -979,7 +967,7 @@ Public Class Frm_Main
 
     End Sub
 
-    Private Sub CBox_CType_SelectedIndexChanged(sender As Object, e As EventArgs) Handles CBox_CloudType.SelectedIndexChanged
+    Private Sub CBox_CloudType_SelectedIndexChanged(sender As Object, e As EventArgs) Handles CBox_CloudType.SelectedIndexChanged
 
         Call Me.cloudTypeSelect()
 
