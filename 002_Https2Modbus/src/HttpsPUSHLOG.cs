@@ -211,12 +211,12 @@ public class HttpsPUSHLOG : IDisposable
                 string url;
 	            DateTime d = DateTime.Now;
 	            DateTime d2 = DateTime.Parse(d.AddMinutes(-1).ToString("yyyy/MM/dd 00:00:00"));
-	            TimeZoneInfo jst_ = TimeZoneInfo.FindSystemTimeZoneById("Tokyo Standard Time");
-	            int from_= Cls_Sub.GetUnixTime(TimeZoneInfo.ConvertTimeToUtc(d2, jst_));
+	            TimeZoneInfo jst = TimeZoneInfo.FindSystemTimeZoneById("Tokyo Standard Time");
+	            int fromTime= Cls_Sub.GetUnixTime(TimeZoneInfo.ConvertTimeToUtc(d2, jst));
 
                 url = comSet.CloudUrl.Trim('/') + "/historical/" + gatewayId;
                 url += "/?messageIds=" + messageId;
-                url += "&from=" + from_.ToString();
+                url += "&from=" + fromTime.ToString();
 
                 // ヘッダ
                 httpClient.DefaultRequestHeaders.ExpectContinue = false;
