@@ -129,7 +129,7 @@ Public Class SignalListTests
     End Function
 
     <Fact>
-    Public Sub C1_StartsWithTheMMCloudPanelAndSwitchesPanelsAndProxy()
+    Public Sub StartsWithTheMMCloudPanelAndSwitchesPanelsAndProxy()
         Assert.Equal(("MMCloud/Y's-Cloud", True, False), (frm.CBox_CloudType.Text, frm.Panel_MMCloud.Visible, frm.Panel_PUSHLOG.Visible))
         frm.CBox_CloudType.SelectedItem = "PUSHLOG"
         Assert.Equal((False, True), (frm.Panel_MMCloud.Visible, frm.Panel_PUSHLOG.Visible))
@@ -139,7 +139,7 @@ Public Class SignalListTests
     End Sub
 
     <Fact>
-    Public Sub C2_LoadReadsTypeAndProxyFromTheProgramFolderSettings()
+    Public Sub LoadReadsTypeAndProxyFromTheProgramFolderSettings()
         Assert.Contains("通信設定ファイルが見つかりません", Dialogs.Run(Sub() frm.Btn_Load.PerformClick()).Single())
         File.WriteAllText(programCsv, "[Cloud]" & vbCrLf & "Type=Other" & vbCrLf)
         Assert.Contains("Type=Other", Dialogs.Run(Sub() frm.Btn_Load.PerformClick()).Single())
@@ -150,7 +150,7 @@ Public Class SignalListTests
     End Sub
 
     <Fact>
-    Public Sub C3_GatewayEntriesAreCheckedAddedUpdatedAndDeleted()
+    Public Sub GatewayEntriesAreCheckedAddedUpdatedAndDeleted()
         frm.CBox_CloudType.SelectedItem = "PUSHLOG"
         Dim add = Function(id As String, key As String) As List(Of String)
                       frm.TBox_PL_gatewayId.Text = id
@@ -178,13 +178,13 @@ Public Class SignalListTests
     End Sub
 
     <Fact>
-    Public Sub C4_TheOutputFileIsChosenInADialog()
+    Public Sub TheOutputFileIsChosenInADialog()
         Dialogs.Run(Sub() frm.Btn_Snsyo.PerformClick(), other:=Sub(f) ChooseFile(f, Path.Combine(dir, "list.csv")))
         Assert.Equal(Path.Combine(dir, "list.csv"), frm.TBox_Path.Text)
     End Sub
 
     <Fact>
-    Public Sub C5_RunWritesTheMMCloudSignalListAndChecksItsInput()
+    Public Sub RunWritesTheMMCloudSignalListAndChecksItsInput()
         Assert.Contains("出力ファイル名が設定されていません", Run().Single())
         frm.TBox_Path.Text = Path.Combine(dir, "mm.txt")                 ' as the file dialog gives it
         frm.TBox_MM_Url.Text = "http://127.0.0.1:1/"
@@ -208,7 +208,7 @@ Public Class SignalListTests
     End Sub
 
     <Fact>
-    Public Sub C5_RunWritesThePushlogListAndNamesTheGatewaysThatFailed()
+    Public Sub RunWritesThePushlogListAndNamesTheGatewaysThatFailed()
         frm.CBox_CloudType.SelectedItem = "PUSHLOG"
         frm.TBox_Path.Text = dir & "\pl.csv"
         Using srv = FakeClouds.Pushlog()
@@ -243,7 +243,7 @@ Public Class SignalListTests
     End Sub
 
     <Fact>
-    Public Sub C6_CloseEndsTheProgram()
+    Public Sub CloseEndsTheProgram()
         Dim bin As String = Path.GetDirectoryName(GetType(Frm_Main).Assembly.Location)
         Dim psi As New ProcessStartInfo("mono", "CloudSignalListCreate.exe") With {.WorkingDirectory = bin, .UseShellExecute = False}
         Dim known As New List(Of String)(Windows("Cloud Socket Q"))

@@ -73,7 +73,7 @@ public class GatewayStartTests : IClassFixture<GatewayStartTests.Run>
     public GatewayStartTests(Run run) { gw = run.Gw; }
 
     [Fact]
-    public void G1_StartsAndReadsTheSettingsNamedInTheIni()
+    public void StartsAndReadsTheSettingsNamedInTheIni()
     {
         Assert.Contains("[INFO] START!!", gw.Log);
         Assert.Contains("通信設定ファイル読込み開始", gw.Log);
@@ -81,7 +81,7 @@ public class GatewayStartTests : IClassFixture<GatewayStartTests.Run>
     }
 
     [Fact]
-    public void G4_ServesTheConfiguredRegistersAndBits()
+    public void ServesTheConfiguredRegistersAndBits()
     {
         using (var conn = new ModbusConn(gw.Port))
         {
@@ -93,7 +93,7 @@ public class GatewayStartTests : IClassFixture<GatewayStartTests.Run>
     }
 
     [Fact]
-    public void G5_AFirstStartBeginsTheTrial()
+    public void AFirstStartBeginsTheTrial()
     {
         Assert.True(gw.WaitLog("トライアル実行を開始します。トライアル実行期間はあと14日です。"), gw.Log);
     }
@@ -102,7 +102,7 @@ public class GatewayStartTests : IClassFixture<GatewayStartTests.Run>
 public class GatewayReloadTests
 {
     [Fact]
-    public void G2_G5_ReloadsOnNoticeAndKeepsTheLicenceLimits()
+    public void ReloadsOnNoticeAndKeepsTheLicenceLimits()
     {
         string dir;
         using (var gw = new GatewayProcess(2))

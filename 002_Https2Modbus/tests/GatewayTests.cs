@@ -45,7 +45,7 @@ public class GatewayTests : IClassFixture<GatewayFixture>
     public GatewayTests(GatewayFixture f) { this.f = f; }
 
     [Fact]
-    public void G2_ReadSettingParsesCloudModbusAndSignals()
+    public void ReadSettingParsesCloudModbusAndSignals()
     {
         Assert.True(f.Load("PUSHLOG",
             new[] { ",1,1,1,0,CA,k1,k2,k3,k4", ",1,1,1,0,DUP,,,,", ",3,0,3,1,OFF,,,,", ",5,1,5,2,,,,," },
@@ -65,7 +65,7 @@ public class GatewayTests : IClassFixture<GatewayFixture>
     }
 
     [Fact]
-    public void G2_CleanOnUpdateClearsTheServedMemory()
+    public void CleanOnUpdateClearsTheServedMemory()
     {
         f.Mem.MemLASet(7, 12.5f);
         f.Mem.MemLDSet(7, (short)1);
@@ -75,7 +75,7 @@ public class GatewayTests : IClassFixture<GatewayFixture>
     }
 
     [Fact]
-    public async Task G3_EFinderValuesGoToAnalogAndDigitalMemory()
+    public async Task EFinderValuesGoToAnalogAndDigitalMemory()
     {
         Assert.True(f.Load("eFinder", new[] { ",11,1,11,0,101,101,,," }, new[] { ",12,1,12,,102,102,,," }));
         using (var srv = new LocalServer((req, body, res) =>
@@ -92,7 +92,7 @@ public class GatewayTests : IClassFixture<GatewayFixture>
     }
 
     [Fact]
-    public async Task G3_YsCloudTakesTheNewestRowOfEachDevice()
+    public async Task YsCloudTakesTheNewestRowOfEachDevice()
     {
         Assert.True(f.Load("MMCloud/Y's-Cloud",
             new[] { ",21,1,21,2,D9-5,D9,cd,D9,5", ",23,1,23,1,D9-6,D9,cd,D9,6" }, new[] { ",22,1,22,,D9-7,D9,cd,D9,7" }));
@@ -123,7 +123,7 @@ public class GatewayTests : IClassFixture<GatewayFixture>
     }
 
     [Fact]
-    public async Task G3_PushlogJoinsTriggersAndConvertsRawFormats()
+    public async Task PushlogJoinsTriggersAndConvertsRawFormats()
     {
         const string gw = "100000000000001";
         Assert.True(f.Load("PUSHLOG",
@@ -150,7 +150,7 @@ public class GatewayTests : IClassFixture<GatewayFixture>
     }
 
     [Fact]
-    public void G3_SetRulesKeepDigitalsInRangeAndUseErrValForText()
+    public void SetRulesKeepDigitalsInRangeAndUseErrValForText()
     {
         Priv.Set(f.Frm, "m_errVal", 9f);
         Assert.False((bool)Priv.Call(f.Frm, "setAna", 41, "n/a", 0));
@@ -162,7 +162,7 @@ public class GatewayTests : IClassFixture<GatewayFixture>
     }
 
     [Fact]
-    public void G4_ModbusAnswersRegistersAndBitsAndFiltersIPs()
+    public void ModbusAnswersRegistersAndBitsAndFiltersIPs()
     {
         int port = TestUtil.FreePort();
         Assert.True(f.Load("PUSHLOG", new[] { ",1,1,1,0,C1,,,,", ",3,1,3,1,C3,,,," }, new[] { ",1,1,1,,C5,,,,", ",3,1,3,,C6,,,," },
@@ -223,7 +223,7 @@ public class GatewayTests : IClassFixture<GatewayFixture>
     }
 
     [Fact]
-    public void G5_ExpiryNoticeShowsTheLicenceEnd()
+    public void ExpiryNoticeShowsTheLicenceEnd()
     {
         var frmN = Priv.Get<FrmNotify>(f.Frm, "frmN");
         frmN.PeriodUse = DateTime.Today.AddDays(30);
@@ -234,7 +234,7 @@ public class GatewayTests : IClassFixture<GatewayFixture>
     }
 
     [Fact]
-    public void G6_TrayMenuShowsTheWindowAndOpensTheLog()
+    public void TrayMenuShowsTheWindowAndOpensTheLog()
     {
         string bin = TestUtil.TempDir(), args = Path.Combine(bin, "args.txt");
         File.WriteAllText(Path.Combine(bin, "notepad"), "#!/bin/sh\necho \"$@\" > '" + args + "'\n");

@@ -106,7 +106,7 @@ Public Class GatewayLinkTests
     End Function
 
     <Fact>
-    Public Sub S9_TheGatewayReloadsTheSavedSettingsAndServesTheRows()
+    Public Sub TheGatewayReloadsTheSavedSettingsAndServesTheRows()
         Dim files As New SettingFiles(modbusPort:=FreePort())
         files.InstallPrograms()
         Dim psi As New ProcessStartInfo("mono", "Https2Modbus.exe") With {.WorkingDirectory = files.Dir, .UseShellExecute = False}

@@ -21,7 +21,7 @@ Public Class SettingToolTests
     End Function
 
     <Fact>
-    Public Sub S1_StartAsksThePasswordAndOffersFirstSettingAndReset()
+    Public Sub StartAsksThePasswordAndOffersFirstSettingAndReset()
         Assert.Equal("", frm.Password)                       ' "Ps" decrypts empty with the hidden key
         Dim input As New Frm_InputPw With {.SettingPassword = frm.Password}
         input.Txb_PW.Text = "wrong"
@@ -49,7 +49,7 @@ Public Class SettingToolTests
     End Sub
 
     <Fact>
-    Public Sub S2_ThePictureOpensChangePasswordWhichChecksTheOldOne()
+    Public Sub ThePictureOpensChangePasswordWhichChecksTheOldOne()
         Dim msgs = Dialogs.Run(Sub() Click(frm.Pct_PwRst), other:=
             Sub(f As Form)
                 Dim dlg = CType(f, Frm_ChangePw)
@@ -68,7 +68,7 @@ Public Class SettingToolTests
     End Sub
 
     <Fact>
-    Public Sub S3_LoadFillsSettingsLicenceAndCollatedLists()
+    Public Sub LoadFillsSettingsLicenceAndCollatedLists()
         Assert.Empty(loadMessages)
         Assert.Equal(("Line 1", "first" & vbCrLf & "second", True), (frm.TBox_Title.Text, frm.TBox_Comment.Text, frm.ChkBox_CleanOnUpdate.Checked))
         Assert.Equal(("MMCloud/Y's-Cloud", "60", "5"), (frm.CBox_CloudType.Text, frm.TBox_Sec.Text, frm.TBox_Offset.Text))
@@ -82,7 +82,7 @@ Public Class SettingToolTests
     End Sub
 
     <Fact>
-    Public Sub S4_ModbusRowsAreAddedDeletedEditedImportedAndLinkedToCloudSignals()
+    Public Sub ModbusRowsAreAddedDeletedEditedImportedAndLinkedToCloudSignals()
         ' the grid and the row buttons lie inside their page at the start size and after a resize
         For Each size In {frm.Size, New Drawing.Size(1270, 1000)}
             frm.Size = size
@@ -127,7 +127,7 @@ Public Class SettingToolTests
     End Sub
 
     <Fact>
-    Public Sub S5_CloudRowsAreAddedImportedAndTheirCidSplitIntoKeys()
+    Public Sub CloudRowsAreAddedImportedAndTheirCidSplitIntoKeys()
         frm.DGViewC.CurrentCell = frm.DGViewC.Rows(0).Cells(0)
         frm.Btn_Cadd.PerformClick()
         frm.Btn_Cladd.PerformClick()
@@ -159,7 +159,7 @@ Public Class SettingToolTests
     End Sub
 
     <Fact>
-    Public Sub S6_CloudTypeChangeAsksAndPushlogGatewaysAreChecked()
+    Public Sub CloudTypeChangeAsksAndPushlogGatewaysAreChecked()
         frm.TabControl.SelectedTab = frm.TabPage3
         frm.TBox_User.Text = "user"
         Dialogs.Run(Sub() frm.CBox_CloudType.SelectedItem = "PUSHLOG", DialogResult.No)
@@ -189,7 +189,7 @@ Public Class SettingToolTests
     End Sub
 
     <Fact>
-    Public Sub S7_FilterAddressesAreCheckedAddedAndDeleted()
+    Public Sub FilterAddressesAreCheckedAddedAndDeleted()
         frm.TabControl.SelectedTab = frm.TabPage4
         frm.TBox_FilIP.Text = "192.168.1"
         Assert.Equal({"IPアドレスの設定が不正です。"}, Dialogs.Run(Sub() frm.Btn_Add.PerformClick()))
@@ -203,7 +203,7 @@ Public Class SettingToolTests
     End Sub
 
     <Fact>
-    Public Sub S8_ChoosingFilesReloadsFromThem()
+    Public Sub ChoosingFilesReloadsFromThem()
         Dim other As New SettingFiles("PUSHLOG", 2502)
         Dialogs.Run(Sub() CallPrivate(frm, "btn_CommonFile_Click", Nothing, EventArgs.Empty), other:=Sub(f) ChooseFile(f, other.F("Https2Modbus.csv")))
         Assert.Equal((other.F("Https2Modbus.csv"), "2502", other.F("ListCloud.csv")), (frm.TBox_CommonFile.Text, frm.TBox_M_Port.Text, frm.TBox_FileCloudList.Text))
@@ -215,7 +215,7 @@ Public Class SettingToolTests
     End Sub
 
     <Fact>
-    Public Sub S9_SaveWritesSettingsListsAndTheNotice()
+    Public Sub SaveWritesSettingsListsAndTheNotice()
         frm.TBox_Comment.Text = "line A" & vbCrLf & "line B"
         Dim msgs = Dialogs.Run(Sub() frm.Btn_AllSave.PerformClick(), DialogResult.Yes)
         Assert.Equal({"保存しますか？"}, msgs)
@@ -232,7 +232,7 @@ Public Class SettingToolTests
     End Sub
 
     <Fact>
-    Public Sub S10_ReloadAllRestoresTheSavedSettings()
+    Public Sub ReloadAllRestoresTheSavedSettings()
         frm.TBox_Sec.Text = "999"
         frm.DGViewMA.Rows.Clear()
         Dim msgs = Dialogs.Run(Sub() frm.Btn_AllLoad.PerformClick(), DialogResult.Yes)
@@ -241,7 +241,7 @@ Public Class SettingToolTests
     End Sub
 
     <Fact>
-    Public Sub S11_CloseAsksFirst()
+    Public Sub CloseAsksFirst()
         Dim msgs = Dialogs.Run(Sub() frm.Btn_End.PerformClick(), DialogResult.No)
         Assert.Equal({"終了しますか？"}, msgs)
         msgs = Dialogs.Run(Sub() frm.Close(), DialogResult.No)
@@ -274,7 +274,7 @@ Public Class SettingToolTests
     End Sub
 
     <Fact>
-    Public Sub S12_TheToolLogsStartAndSave()
+    Public Sub TheToolLogsStartAndSave()
         Dialogs.Run(Sub() frm.Btn_AllSave.PerformClick(), DialogResult.Yes)
         Dim lines = Log().Split({vbCrLf}, StringSplitOptions.RemoveEmptyEntries)
         Assert.Matches("^\d{4}/\d\d/\d\d \d\d:\d\d:\d\d\.\d{3} #INFO# START!!$", lines.Last(Function(l) l.Contains("START!!")))
@@ -282,7 +282,7 @@ Public Class SettingToolTests
     End Sub
 
     <Fact>
-    Public Sub S13_TabsSwitchTheCloudListAndResizeTheModbusTabs()
+    Public Sub TabsSwitchTheCloudListAndResizeTheModbusTabs()
         frm.TabControl.SelectedTab = frm.TabPage3
         Assert.False(frm.DGViewC.Visible Or frm.Btn_Put.Visible)
         frm.Width = 1420
