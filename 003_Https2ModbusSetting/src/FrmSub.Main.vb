@@ -68,14 +68,14 @@ Partial Public Class FrmSub
     ''' </summary>
     Private Sub FrmSub_Closing(sender As System.Object, e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         ' Answering No cancels the close and the form stays open.
-        If FromClose() = False Then
+        If FormClose() = False Then
             e.Cancel = True
         End If
     End Sub
     ''' <summary>
     ''' フォームクローズ時の処理
     ''' </summary>
-    Private Function FromClose() As Boolean
+    Private Function FormClose() As Boolean
         ' No is the default button, so Enter does not exit.
         If MessageBox.Show("終了しますか？", APP_NAME, MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = System.Windows.Forms.DialogResult.Yes Then
             'アプリケーション終了
@@ -380,7 +380,7 @@ Partial Public Class FrmSub
 
 #Region "終了"
     Private Sub Btn_End_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Btn_End.Click
-        FromClose()
+        FormClose()
     End Sub
 #End Region
 
