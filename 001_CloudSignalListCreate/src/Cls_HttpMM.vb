@@ -25,13 +25,13 @@ Public Class Cls_HttpMM
     Public Async Function GetToken() As Task(Of String)
         Using Client = NewClient()
             Try
-                Dim RRUrl As String = Url.Trim("/") & "/MMCloudRestApi/o/token/"
+                Dim RequestUrl As String = Url.Trim("/") & "/MMCloudRestApi/o/token/"
                 'Basic認証 client_id:client_secret
                 Client.DefaultRequestHeaders.Authorization = New AuthenticationHeaderValue("Basic",
                     Convert.ToBase64String(System.Text.Encoding.ASCII.GetBytes(ClientId & ":" & Client_secret)))
                 Dim content = New FormUrlEncodedContent(New Dictionary(Of String, String) From {
                     {"grant_type", "password"}, {"companyid", Companyid}, {"username", User}, {"password", Password}})
-                Dim response = Await Client.PostAsync(RRUrl, content)
+                Dim response = Await Client.PostAsync(RequestUrl, content)
                 If response.StatusCode <> Net.HttpStatusCode.OK Then Return TOKEN_ERR
                 Dim tkn = JObject.Parse(Await response.Content.ReadAsStringAsync())("access_token")
                 Return If(tkn Is Nothing, TOKEN_ERR, tkn.ToString())
@@ -45,9 +45,9 @@ Public Class Cls_HttpMM
     ''' 機器一覧を1ページ分取得する（GroupId指定時はそのグループのみ）
     ''' </summary>
     Public Async Function GetDev(ByVal page As Integer) As Task(Of String)
-        Dim RRUrl As String = Url.Trim("/") & "/MMCloudRestApi/d/device/?page=" & page
-        If GroupId <> "" Then RRUrl &= "&group_id=" & Uri.EscapeDataString(GroupId)
-        Return Await GetJson(RRUrl)
+        Dim RequestUrl As String = Url.Trim("/") & "/MMCloudRestApi/d/device/?page=" & page
+        If GroupId <> "" Then RequestUrl &= "&group_id=" & Uri.EscapeDataString(GroupId)
+        Return Await GetJson(RequestUrl)
     End Function
 
     ''' <summary>
@@ -57,12 +57,12 @@ Public Class Cls_HttpMM
         Return Await GetJson(Url.Trim("/") & "/MMCloudRestApi/d/model/?model_sid=" & Uri.EscapeDataString(Model_sid))
     End Function
 
-    Private Async Function GetJson(ByVal RRUrl As String) As Task(Of String)
+    Private Async Function GetJson(ByVal RequestUrl As String) As Task(Of String)
         Using Client = NewClient()
             Try
                 'Bearer token 顧客ID
                 Client.DefaultRequestHeaders.Authorization = New AuthenticationHeaderValue("Bearer", Token & " " & Companyid)
-                Dim response = Await Client.GetAsync(RRUrl)
+                Dim response = Await Client.GetAsync(RequestUrl)
                 Return Await response.Content.ReadAsStringAsync()
             Catch ex As Exception
                 Return "[ERR] " & ex.Message

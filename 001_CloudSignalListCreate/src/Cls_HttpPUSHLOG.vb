@@ -26,11 +26,11 @@ Public Class Cls_HttpPUSHLOG
                     handler.UseProxy = True
                 End If
 
-                Dim RRUrl As String = ""
-                RRUrl = Url.Trim("/") & "/devices/" & gatewayId
+                Dim RequestUrl As String = ""
+                RequestUrl = Url.Trim("/") & "/devices/" & gatewayId
                 Client.DefaultRequestHeaders.ExpectContinue = False
                 'GET 요청 메세지 작성
-                Dim message = New HttpRequestMessage(HttpMethod.Get, RRUrl)
+                Dim message = New HttpRequestMessage(HttpMethod.Get, RequestUrl)
                 'API Key
                 message.Headers.Add("X-Pushlog-API-Key", key)
                 '프로토콜 tls 1.0 / 1.1 / 1.2
