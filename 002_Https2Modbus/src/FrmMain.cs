@@ -953,7 +953,7 @@ namespace Https2Modbus
                     if (m_httpsErrFlg != -1 && m_threadStop_HttpsFlg == false && m_threadStopFlg == false)
                     {
                         m_httpsErrFlg = -1;
-                        g_log.WriteTraceLog("[ERR] " + "クラウド セッションID取得失敗");
+                        g_log.WriteTraceLog("[ERR] クラウド セッションID取得失敗");
                     }
                     return "";
                 }
@@ -962,11 +962,11 @@ namespace Https2Modbus
                     if (m_httpsErrFlg != 1)
                     {
                         m_httpsErrFlg = 1;
-                        g_log.WriteTraceLog("[INFO] " + "クラウド セッションID取得成功");
+                        g_log.WriteTraceLog("[INFO] クラウド セッションID取得成功");
                     }
                     else if ((m_comSet.DebugLog & 1) == 1)
                     {
-                        g_log.WriteTraceLog("[INFO] " + "クラウド セッションID取得済み");
+                        g_log.WriteTraceLog("[INFO] クラウド セッションID取得済み");
                     }
                 }
 
@@ -997,7 +997,7 @@ namespace Https2Modbus
                         string retVal = await Https.GetVal(jsessionid, keys, g_log);
                         if ((m_comSet.DebugLog & 1) == 1)
                         {
-                            g_log.WriteTraceLog("[INFO] " + " key=" + keys + " get=" + retVal);
+                            g_log.WriteTraceLog("[INFO]  key=" + keys + " get=" + retVal);
                         }
                         s = keys;
                         cnt = 0;
@@ -1010,7 +1010,7 @@ namespace Https2Modbus
                             {
                                 if (m_httpsErrFlg != -1)
                                 {
-                                    g_log.WriteTraceLog("[ERR] " + "クラウド データ取得失敗 key=" + s + " s = "+ retVal);
+                                    g_log.WriteTraceLog("[ERR] クラウド データ取得失敗 key=" + s + " s = "+ retVal);
                                 }
                             }
                             else
@@ -1072,7 +1072,7 @@ namespace Https2Modbus
                     if (m_httpsErrFlg != -1 && m_threadStop_HttpsFlg == false && m_threadStopFlg == false)
                     {
                         m_httpsErrFlg = -1;
-                        g_log.WriteTraceLog("[ERR] " + "クラウド セッションID取得失敗");
+                        g_log.WriteTraceLog("[ERR] クラウド セッションID取得失敗");
                     }
                     return "";
                 }
@@ -1081,11 +1081,11 @@ namespace Https2Modbus
                     if (m_httpsErrFlg != 1)
                     {
                         m_httpsErrFlg = 1;
-                        g_log.WriteTraceLog("[INFO] " + "クラウド セッションID取得成功");
+                        g_log.WriteTraceLog("[INFO] クラウド セッションID取得成功");
                     }
                     else if ((m_comSet.DebugLog & 1) == 1)
                     {
-                        g_log.WriteTraceLog("[INFO] " + "クラウド セッションID取得済み");
+                        g_log.WriteTraceLog("[INFO] クラウド セッションID取得済み");
                     }
                 }
                 int cnt = 0;
@@ -1459,14 +1459,14 @@ namespace Https2Modbus
             {
                 if (m_httpsErrFlg != -1)
                 {
-                    g_log.WriteTraceLog("[ERR] " + "クラウド データ取得[全]失敗！！");                    
+                    g_log.WriteTraceLog("[ERR] クラウド データ取得[全]失敗！！");                    
                 }
                 m_httpsErrFlg = -1;
                 return "";
             }
             if (m_httpsErrFlg == -1)
             {
-                g_log.WriteTraceLog("[INFO] " + "クラウド データ取得[全]失敗[復帰]！！ (接続失敗数" + cloudConnectErrCnt.ToString() + "/" + gatewayIdMax.ToString() + ")");
+                g_log.WriteTraceLog("[INFO] クラウド データ取得[全]失敗[復帰]！！ (接続失敗数" + cloudConnectErrCnt.ToString() + "/" + gatewayIdMax.ToString() + ")");
             }
             m_httpsErrFlg = 1;
 
